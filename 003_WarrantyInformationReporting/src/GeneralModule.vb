@@ -316,7 +316,7 @@ ByVal vstrDecryptionKey As String) As String
             sLetter = ""
             sString = My.Computer.FileSystem.GetTempFileName
             i = sString.Length
-            Do Until sLetter = "\" Or i = 1
+            Do Until sLetter = Path.DirectorySeparatorChar Or i = 1
                 i -= 1
                 sLetter = sString.Substring(i, 1)
                 j += 1

@@ -56,6 +56,8 @@ Public Class frmAddLicenseKey
                 iPos = sText.IndexOf(":")
                 sText = sText.Substring(iPos + 1)
                 gsCompanyName = sText.Trim
+                SaveToConfig("LicenseKey", gsLicenseKey)
+                SaveToConfig("CompanyName", gsCompanyName)
 
             End If
 
