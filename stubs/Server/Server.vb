@@ -1,0 +1,104 @@
+' STAND-IN: a small HTTP server on 127.0.0.1 answering, in place of the maker's servers, the warranty
+' services WIRE and WIRO (GetWarrantyData). Not the real services.
+'
+'   mono StandInServer.exe <port> <data folder>
+'
+' The data folder holds warranty.xml, the warranty records:
+'   <warranty>
+'     <record sSerialNumber="CZC1234XYZ" sManufacturer="HP" sHWEndDate="2027-02-01" ... />
+'   </warranty>
+' A request is answered with the record whose sSerialNumber equals one of the serials it sends
+' (serial number, BIOS, enclosure or baseboard); each attribute becomes the answer's field of that
+' name, and the model and manufacturer sent fill those the record leaves out. An unknown serial
+' gets the not-found answer: every date 1980-01-01 and data source check 100. Each request is
+' appended, field by field, to requests.log in the data folder.
+Imports System.Net
+Imports System.Text
+
+Module Server
+
+    Private msDataFolder As String
+    Private ReadOnly SoapNs As XNamespace = "http://schemas.xmlsoap.org/soap/envelope/"
+    Private ReadOnly TempUri As XNamespace = "http://tempuri.org/"
+
+    Sub Main(ByVal args() As String)
+        msDataFolder = Path.GetFullPath(args(1))
+        Directory.CreateDirectory(msDataFolder)
+        Dim oListener As New HttpListener
+        oListener.Prefixes.Add("http://127.0.0.1:" & args(0) & "/")
+        oListener.Start()
+        Console.WriteLine("Stand-in server listening on http://127.0.0.1:" & args(0) & "/, data in " & msDataFolder)
+        Do
+            Dim oContext As HttpListenerContext = oListener.GetContext()
+            Try
+                Answer(oContext)
+            Catch ex As Exception
+                Console.WriteLine("Error: " & ex.Message)
+                Reply(oContext, 500, Envelope(New XElement(SoapNs + "Fault", New XElement("faultcode", "soap:Server"), New XElement("faultstring", ex.Message))))
+            End Try
+        Loop
+    End Sub
+
+    Private Sub Answer(ByVal oContext As HttpListenerContext)
+        Dim sBody As String
+        Using oReader As New StreamReader(oContext.Request.InputStream, Encoding.UTF8)
+            sBody = oReader.ReadToEnd()
+        End Using
+        Dim sPath As String = oContext.Request.Url.AbsolutePath
+        Console.WriteLine(oContext.Request.HttpMethod & " " & sPath)
+        Dim oCall As XElement = XDocument.Parse(sBody).Descendants(SoapNs + "Body").Elements().First()
+        Dim sService As String = sPath.Trim("/"c).Split("/"c)(0).ToUpperInvariant()
+        Select Case sService
+            Case "WIRE", "WIRO"
+                Reply(oContext, 200, Envelope(GetWarrantyData(sService, oCall)))
+            Case Else
+                Throw New Exception("Unknown service: " & sPath)
+        End Select
+    End Sub
+
+    Private Function GetWarrantyData(ByVal sService As String, ByVal oCall As XElement) As XElement
+        Dim oInput As Dictionary(Of String, String) = oCall.Elements().First().Elements().ToDictionary(Function(e) e.Name.LocalName, Function(e) e.Value, StringComparer.OrdinalIgnoreCase)
+        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), sService & " GetWarrantyData " & String.Join(" ", oInput.Select(Function(kv) kv.Key & "=" & kv.Value)) & vbLf)
+
+        Dim oSerials = {"sSerialNumber", "sBIOSSN", "sESN", "sBBSN"}.Select(Function(k) If(oInput.ContainsKey(k), oInput(k).Trim(), "")).Where(Function(s) s <> "" AndAlso s <> "n/a").ToList()
+        Dim sFile As String = Path.Combine(msDataFolder, "warranty.xml")
+        Dim oRecord As XElement = Nothing
+        If File.Exists(sFile) Then
+            oRecord = XElement.Load(sFile).Elements("record").FirstOrDefault(Function(r) oSerials.Contains(CStr(r.Attribute("sSerialNumber")), StringComparer.OrdinalIgnoreCase))
+        End If
+
+        Dim oAnswer As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        oAnswer("sSerialNumber") = If(oSerials.FirstOrDefault(), "")
+        oAnswer("sModel") = If(oInput.ContainsKey("sModel"), oInput("sModel"), "")
+        oAnswer("sManufacturer") = If(oInput.ContainsKey("sManufacturer"), oInput("sManufacturer"), "")
+        oAnswer("sSecondModel") = If(oInput.ContainsKey("sSecondModel"), oInput("sSecondModel"), "")
+        If oRecord Is Nothing Then
+            For Each sDate As String In {"sHWStartDate", "sHWEndDate", "sSWStartDate", "sSWEndDate"}
+                oAnswer(sDate) = "1980-01-01"
+            Next
+            oAnswer("sDescription") = "Not found"
+            oAnswer("iDataSourceCheck") = "100"
+        Else
+            oAnswer("iDataSourceCheck") = "1"
+            For Each a As XAttribute In oRecord.Attributes()
+                oAnswer(a.Name.LocalName) = a.Value
+            Next
+        End If
+        Return New XElement(TempUri + "GetWarrantyDataResponse",
+                            New XElement(TempUri + "GetWarrantyDataResult", oAnswer.Select(Function(kv) New XElement(TempUri + kv.Key, kv.Value))))
+    End Function
+
+    Private Function Envelope(ByVal oContent As XElement) As XDocument
+        Return New XDocument(New XElement(SoapNs + "Envelope", New XAttribute(XNamespace.Xmlns + "soap", SoapNs), New XElement(SoapNs + "Body", oContent)))
+    End Function
+
+    Private Sub Reply(ByVal oContext As HttpListenerContext, ByVal iStatus As Integer, ByVal oDocument As XDocument)
+        Dim bytBody() As Byte = Encoding.UTF8.GetBytes(oDocument.Declaration?.ToString() & oDocument.ToString(SaveOptions.DisableFormatting))
+        oContext.Response.StatusCode = iStatus
+        oContext.Response.ContentType = "text/xml; charset=utf-8"
+        oContext.Response.ContentLength64 = bytBody.Length
+        oContext.Response.OutputStream.Write(bytBody, 0, bytBody.Length)
+        oContext.Response.Close()
+    End Sub
+
+End Module
