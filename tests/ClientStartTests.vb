@@ -41,8 +41,8 @@ Public Class ClientStartTests
 
     <Fact>
     Public Sub CommandLine_QuotedSwitchValuesAreRead()
-        Dim sDir As String = NewTempDir()
-        RunClient("/AUTO /VERBOSE /WEBSERVICE\""WIRO\"" /CO\""Acme Corp\"" /KEY\""K-1\""", sDir)
+        Dim sDir As String = ClientCopy(FreePort())
+        RunClient(sDir, "/AUTO /VERBOSE /WEBSERVICE\""WIRO\"" /CO\""Acme Corp\"" /KEY\""K-1\""", sDir)
         Dim sLog As String = ReadLog(sDir)
         Assert.Contains("Company Name: Acme Corp", sLog)
         Assert.Contains("WebService: WIRO", sLog)

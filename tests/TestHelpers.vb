@@ -1,12 +1,18 @@
 Imports System.Configuration
+Imports System.Net
+Imports System.Net.Sockets
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Points the client's config and log at copies in a fresh temp folder, and starts the client as a
-''' process with a command line.
+''' Gives the client a config, a log and a WMI repository of its own in a temp folder, seeds the
+''' repository, and starts the client or the stand-in server as processes.
 ''' </summary>
 Module TestHelpers
 
     Public ReadOnly BinDir As String = Path.GetDirectoryName(GetType(TestHelpers).Assembly.Location)
+    Public Const HPSerial As String = "CZC1234XYZ"
+    Public Const DellSerial As String = "DELL5678"
 
     Public Function NewTempDir() As String
         Dim sDir As String = Path.Combine(Path.GetTempPath(), "wirtest_" & Guid.NewGuid().ToString("N"))
@@ -25,13 +31,63 @@ Module TestHelpers
         Return sDir
     End Function
 
-    ''' <summary>Runs the client exe under Mono with sArgs; TMPDIR puts its log in sTempDir.</summary>
-    Public Function RunClient(ByVal sArgs As String, ByVal sTempDir As String) As Integer
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(BinDir, "WarrantyInformationReporting.exe") & """ " & sArgs)
+    ''' <summary>Writes a computer's hardware into a WMI repository folder.</summary>
+    Public Sub SeedComputer(ByVal sRepository As String, ByVal sComputer As String, ByVal sManufacturer As String, ByVal sSerial As String)
+        Dim sCimv2 As String = Path.Combine(sRepository, sComputer, "root", "cimv2")
+        Directory.CreateDirectory(sCimv2)
+        Directory.CreateDirectory(Path.Combine(sRepository, sComputer, "root", "wmi"))
+        Dim oClasses As New Dictionary(Of String, XElement) From {
+            {"Win32_BIOS", New XElement("instance", New XAttribute("SerialNumber", sSerial), New XAttribute("ReleaseDate", "20200115000000.000000+000"))},
+            {"Win32_BaseBoard", New XElement("instance", New XAttribute("SerialNumber", "BB-" & sSerial))},
+            {"Win32_SystemEnclosure", New XElement("instance", New XAttribute("SerialNumber", sSerial))},
+            {"Win32_ComputerSystem", New XElement("instance", New XAttribute("Model", sManufacturer & " Model 800"), New XAttribute("Manufacturer", sManufacturer))},
+            {"Win32_ComputerSystemProduct", New XElement("instance", New XAttribute("Name", sManufacturer & " Model 800 SFF"))},
+            {"Win32_OperatingSystem", New XElement("instance", New XAttribute("Name", "Windows 10 Enterprise"), New XAttribute("Version", "10.0.19045"))}}
+        For Each kv In oClasses
+            Dim oClass As New XElement("class", New XAttribute("name", kv.Key), kv.Value)
+            oClass.Save(Path.Combine(sCimv2, kv.Key & ".xml"))
+        Next
+        Dim oSku As New XElement("class", New XAttribute("name", "MS_SystemInformation"), New XElement("instance", New XAttribute("SystemSKU", "SKU-" & sSerial)))
+        oSku.Save(Path.Combine(sRepository, sComputer, "root", "wmi", "MS_SystemInformation.xml"))
+    End Sub
+
+    ''' <summary>The stored ES_Warranty3 instance of a computer, or Nothing.</summary>
+    Public Function StoredWarranty(ByVal sRepository As String, ByVal sComputer As String) As XElement
+        Dim sFile As String = Path.Combine(sRepository, sComputer, "root", "cimv2", "ES_Warranty3.xml")
+        If Not File.Exists(sFile) Then Return Nothing
+        Return XElement.Load(sFile).Element("instance")
+    End Function
+
+    ''' <summary>Copies the client and its config into a folder of its own, with these settings.</summary>
+    Public Function ClientCopy(ByVal iPort As Integer, Optional ByVal oSettings As Dictionary(Of String, String) = Nothing) As String
+        Dim sDir As String = NewTempDir()
+        For Each sFile As String In Directory.GetFiles(BinDir).Where(Function(f) f.EndsWith(".dll") OrElse f.Contains("WarrantyInformationReporting.exe"))
+            File.Copy(sFile, Path.Combine(sDir, Path.GetFileName(sFile)))
+        Next
+        Dim sConfig As String = Path.Combine(sDir, "WarrantyInformationReporting.exe.config")
+        Dim oConfig As XDocument = XDocument.Load(sConfig)
+        Dim oAll As New Dictionary(Of String, String) From {{"LicenseKey", "TEST-KEY"}, {"CompanyName", "Acme Corp"}}
+        If oSettings IsNot Nothing Then
+            For Each kv In oSettings
+                oAll(kv.Key) = kv.Value
+            Next
+        End If
+        For Each oAdd As XElement In oConfig.Descendants("add")
+            If oAll.ContainsKey(oAdd.@key) Then oAdd.@value = oAll(oAdd.@key)
+            oAdd.@value = oAdd.@value.Replace(":8731/", ":" & iPort & "/")
+        Next
+        oConfig.Save(sConfig)
+        Return sDir
+    End Function
+
+    ''' <summary>Runs the client in sDir under Mono; its log goes to sDir (TMPDIR).</summary>
+    Public Function RunClient(ByVal sDir As String, ByVal sArgs As String, Optional ByVal sRepository As String = "") As Integer
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(sDir, "WarrantyInformationReporting.exe") & """ " & sArgs)
         psi.UseShellExecute = False
-        psi.WorkingDirectory = sTempDir
-        psi.EnvironmentVariables("TMPDIR") = sTempDir
+        psi.WorkingDirectory = sDir
+        psi.EnvironmentVariables("TMPDIR") = sDir
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        psi.EnvironmentVariables("WMI_REPOSITORY") = sRepository
         Using p As Process = Process.Start(psi)
             p.WaitForExit(120000)
             Return p.ExitCode
@@ -42,4 +98,51 @@ Module TestHelpers
         Return File.ReadAllText(Path.Combine(sDir, "WIRv3.log"))
     End Function
 
+    Public Function FreePort() As Integer
+        Dim oListener As New TcpListener(IPAddress.Loopback, 0)
+        oListener.Start()
+        Dim iPort As Integer = CType(oListener.LocalEndpoint, IPEndPoint).Port
+        oListener.Stop()
+        Return iPort
+    End Function
+
 End Module
+
+''' <summary>
+''' The stand-in server, started once for a test class, with warranty records for an HP and a Dell
+''' computer.
+''' </summary>
+Public Class StandInServerFixture
+    Implements IDisposable
+
+    Public ReadOnly Port As Integer = FreePort()
+    Public ReadOnly DataFolder As String = NewTempDir()
+    Private ReadOnly moProcess As Process
+
+    Public Sub New()
+        Dim oRecords As New XElement("warranty",
+            New XElement("record", New XAttribute("sSerialNumber", HPSerial), New XAttribute("sManufacturer", "HP"), New XAttribute("sModel", "HP Model 800 SFF"),
+                         New XAttribute("sDescription", "HP desktop"), New XAttribute("sLine", "EliteDesk"), New XAttribute("sHWStartDate", "2020-02-01"), New XAttribute("sHWEndDate", "2027-02-01"),
+                         New XAttribute("sHWService", "Onsite"), New XAttribute("sHWStatus", "Active"), New XAttribute("sSWStartDate", "2020-02-01"), New XAttribute("sSWEndDate", "2023-02-01"), New XAttribute("sSWService", "Phone")),
+            New XElement("record", New XAttribute("sSerialNumber", DellSerial), New XAttribute("sManufacturer", "Dell Inc."), New XAttribute("sDescription", "Dell desktop"),
+                         New XAttribute("sHWStartDate", "2021-03-01"), New XAttribute("sHWEndDate", "2026-03-01"), New XAttribute("sSWStartDate", "n/a"), New XAttribute("sSWEndDate", "n/a")))
+        oRecords.Save(Path.Combine(DataFolder, "warranty.xml"))
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(BinDir, "StandInServer.exe") & """ " & Port & " """ & DataFolder & """")
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        moProcess = Process.Start(psi)
+        moProcess.StandardOutput.ReadLine()
+    End Sub
+
+    Public ReadOnly Property Requests As String
+        Get
+            Dim sFile As String = Path.Combine(DataFolder, "requests.log")
+            Return If(File.Exists(sFile), File.ReadAllText(sFile), "")
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        moProcess.Kill()
+    End Sub
+
+End Class

@@ -9,9 +9,11 @@
 '   </warranty>
 ' A request is answered with the record whose sSerialNumber equals one of the serials it sends
 ' (serial number, BIOS, enclosure or baseboard); each attribute becomes the answer's field of that
-' name, and the model and manufacturer sent fill those the record leaves out. An unknown serial
-' gets the not-found answer: every date 1980-01-01 and data source check 100. Each request is
-' appended, field by field, to requests.log in the data folder.
+' name, the model and manufacturer sent fill those the record leaves out, and other text fields
+' it leaves out are empty. An unknown serial
+' gets the not-found answer: every date 1980-01-01 and data source check 100; a request with no
+' licence key gets data source check 121 (evaluation) and no data. Each request is appended, with
+' its path and field by field, to requests.log in the data folder.
 Imports System.Net
 Imports System.Text
 
@@ -50,15 +52,15 @@ Module Server
         Dim sService As String = sPath.Trim("/"c).Split("/"c)(0).ToUpperInvariant()
         Select Case sService
             Case "WIRE", "WIRO"
-                Reply(oContext, 200, Envelope(GetWarrantyData(sService, oCall)))
+                Reply(oContext, 200, Envelope(GetWarrantyData(sPath, oCall)))
             Case Else
                 Throw New Exception("Unknown service: " & sPath)
         End Select
     End Sub
 
-    Private Function GetWarrantyData(ByVal sService As String, ByVal oCall As XElement) As XElement
+    Private Function GetWarrantyData(ByVal sPath As String, ByVal oCall As XElement) As XElement
         Dim oInput As Dictionary(Of String, String) = oCall.Elements().First().Elements().ToDictionary(Function(e) e.Name.LocalName, Function(e) e.Value, StringComparer.OrdinalIgnoreCase)
-        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), sService & " GetWarrantyData " & String.Join(" ", oInput.Select(Function(kv) kv.Key & "=" & kv.Value)) & vbLf)
+        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), sPath & " GetWarrantyData " & String.Join(" ", oInput.Select(Function(kv) kv.Key & "=" & kv.Value)) & vbLf)
 
         Dim oSerials = {"sSerialNumber", "sBIOSSN", "sESN", "sBBSN"}.Select(Function(k) If(oInput.ContainsKey(k), oInput(k).Trim(), "")).Where(Function(s) s <> "" AndAlso s <> "n/a").ToList()
         Dim sFile As String = Path.Combine(msDataFolder, "warranty.xml")
@@ -68,16 +70,20 @@ Module Server
         End If
 
         Dim oAnswer As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        For Each sField As String In {"sDescription", "sLine", "sHWService", "sHWServiceLevel", "sHWStatus", "sHWDeliverables", "sSWService", "sSWServiceLevel", "sSWStatus", "sSWDeliverables"}
+            oAnswer(sField) = ""
+        Next
         oAnswer("sSerialNumber") = If(oSerials.FirstOrDefault(), "")
         oAnswer("sModel") = If(oInput.ContainsKey("sModel"), oInput("sModel"), "")
         oAnswer("sManufacturer") = If(oInput.ContainsKey("sManufacturer"), oInput("sManufacturer"), "")
         oAnswer("sSecondModel") = If(oInput.ContainsKey("sSecondModel"), oInput("sSecondModel"), "")
-        If oRecord Is Nothing Then
+        Dim bLicensed As Boolean = oInput.ContainsKey("LKey") AndAlso oInput("LKey") <> ""
+        If oRecord Is Nothing OrElse Not bLicensed Then
             For Each sDate As String In {"sHWStartDate", "sHWEndDate", "sSWStartDate", "sSWEndDate"}
                 oAnswer(sDate) = "1980-01-01"
             Next
             oAnswer("sDescription") = "Not found"
-            oAnswer("iDataSourceCheck") = "100"
+            oAnswer("iDataSourceCheck") = If(bLicensed, "100", "121")
         Else
             oAnswer("iDataSourceCheck") = "1"
             For Each a As XAttribute In oRecord.Attributes()
