@@ -236,7 +236,10 @@ Module Uninstall
 
 
     Private Sub ReadReports()
-
+        m_nodelist = m_xmld.SelectNodes("/WIR/Reports/Report")
+        For Each m_node In m_nodelist
+            AddLine("XML File Report: " & m_node.Item("Name").InnerText & " (Folder: " & m_node.Item("Folder").InnerText & ", SRS: " & m_node.Item("SRS").InnerText & ")", 1)
+        Next
     End Sub
 
     Public Sub AddIntroToLogFile()
@@ -286,7 +289,7 @@ Module Uninstall
         Dim CharPos As Integer = TheTempFileName.Length
         ' Walks back to the last backslash. For "C:\Temp\tmp1A.tmp", which has 17 characters, it
         ' stops at index 7 with discard 10, and Remove leaves "C:\Temp".
-        While Not (stringBuidler = "\" Or CharPos = 1)
+        While Not (stringBuidler = Path.DirectorySeparatorChar Or CharPos = 1)
             CharPos -= 1
             stringBuidler = TheTempFileName.Substring(CharPos, 1)
             discard += 1

@@ -1,5 +1,7 @@
 ' STAND-IN: a small HTTP server on 127.0.0.1 answering, in place of the maker's servers, the warranty
-' services WIRE and WIRO (GetWarrantyData). Not the real services.
+' services WIRE and WIRO (GetWarrantyData), and in place of SQL Server Reporting Services its
+' ReportService2010 endpoint (/ReportServer/ReportService2010.asmx), whose catalogue is the folder
+' ssrs in the data folder. Not the real services.
 '
 '   mono StandInServer.exe <port> <data folder>
 '
@@ -53,6 +55,8 @@ Module Server
         Select Case sService
             Case "WIRE", "WIRO"
                 Reply(oContext, 200, Envelope(GetWarrantyData(sPath, oCall)))
+            Case "REPORTSERVER"
+                Reply(oContext, 200, Envelope(ReportServer(oCall)))
             Case Else
                 Throw New Exception("Unknown service: " & sPath)
         End Select
@@ -92,6 +96,34 @@ Module Server
         End If
         Return New XElement(TempUri + "GetWarrantyDataResponse",
                             New XElement(TempUri + "GetWarrantyDataResult", oAnswer.Select(Function(kv) New XElement(TempUri + kv.Key, kv.Value))))
+    End Function
+
+    ''' <summary>
+    ''' SSRS's ReportService2010: the catalogue is the folder ssrs in the data folder, a catalogue
+    ''' folder a folder and an item a file.
+    ''' </summary>
+    Private Function ReportServer(ByVal oCall As XElement) As XElement
+        Dim ns As XNamespace = oCall.Name.Namespace
+        Dim sCatalogue As String = Path.Combine(msDataFolder, "ssrs")
+        Directory.CreateDirectory(sCatalogue)
+        Dim oResponse As New XElement(ns + (oCall.Name.LocalName & "Response"))
+        Select Case oCall.Name.LocalName
+            Case "GetSystemPermissions"
+                oResponse.Add(New XElement(ns + "Permissions", New XElement(ns + "Operation", "Create Folder"), New XElement(ns + "Operation", "Delete")))
+            Case "DeleteItem"
+                Dim sItem As String = Path.Combine(sCatalogue, oCall.Element(ns + "ItemPath").Value.TrimStart("/"c))
+                If Directory.Exists(sItem) Then
+                    Directory.Delete(sItem, True)
+                ElseIf File.Exists(sItem) Then
+                    File.Delete(sItem)
+                Else
+                    Throw New Exception("The item '" & oCall.Element(ns + "ItemPath").Value & "' cannot be found.")
+                End If
+            Case Else
+                Throw New Exception("Unknown method: " & oCall.Name.LocalName)
+        End Select
+        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), "/ReportServer " & oCall.Name.LocalName & " " & oCall.Value & vbLf)
+        Return oResponse
     End Function
 
     Private Function Envelope(ByVal oContent As XElement) As XDocument
