@@ -82,7 +82,12 @@ Module TestHelpers
 
     ''' <summary>Runs the client in sDir under Mono; its log goes to sDir (TMPDIR).</summary>
     Public Function RunClient(ByVal sDir As String, ByVal sArgs As String, Optional ByVal sRepository As String = "") As Integer
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(sDir, "WarrantyInformationReporting.exe") & """ " & sArgs)
+        Return RunProgram(Path.Combine(sDir, "WarrantyInformationReporting.exe"), sArgs, sDir, sRepository)
+    End Function
+
+    ''' <summary>Runs a program under Mono in sDir, which also takes its log (TMPDIR).</summary>
+    Public Function RunProgram(ByVal sExe As String, ByVal sArgs As String, ByVal sDir As String, ByVal sRepository As String) As Integer
+        Dim psi As New ProcessStartInfo("mono", """" & sExe & """ " & sArgs)
         psi.UseShellExecute = False
         psi.WorkingDirectory = sDir
         psi.EnvironmentVariables("TMPDIR") = sDir

@@ -1,0 +1,165 @@
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+
+''' <summary>
+''' The uninstaller's jobs on a seeded site (registry, WMI repository, the stand-in server's SSRS
+''' catalogue), and the rules they rest on.
+''' </summary>
+Public Class UninstallTests
+    Implements IClassFixture(Of StandInServerFixture)
+
+    Private Const ReportFolder As String = "ConfigMgr_ABC/Warranty Information Reporting v3"
+    Private ReadOnly moServer As StandInServerFixture
+    Private ReadOnly msRepository As String = NewTempDir()
+    Private ReadOnly msSite As String
+    Private ReadOnly msDir As String = NewTempDir()
+
+    Public Sub New(ByVal oServer As StandInServerFixture)
+        moServer = oServer
+        SetSiteType(1)
+        Dim sSms As String = Path.Combine(msRepository, Environment.MachineName, "root", "sms")
+        msSite = Path.Combine(sSms, "site_abc")
+        Directory.CreateDirectory(msSite)
+        WriteClass(sSms, "SMS_ProviderLocation", New XElement("instance", New XAttribute("Machine", Environment.MachineName), New XAttribute("SiteCode", "ABC"), New XAttribute("ProviderForLocalSite", "True")))
+        SetSite("5.00.8790.1000", "8790", True)
+        WriteClass(msSite, "SMS_SCI_SysResUse", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
+            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("SERVER REMOTE NAME", "Value1", "RPSERVER"),
+                         Prop("REPORTSERVERURI", "Value2", "http://127.0.0.1:" & oServer.Port & "/ReportServer"))))
+        WriteClass(msSite, "SMS_Package", New XElement("instance", New XAttribute("PackageID", "ABC00001"), New XAttribute("Name", "Warranty Information Reporting")))
+        WriteClass(msSite, "SMS_InventoryClass", New XElement("instance", New XAttribute("SMSClassID", "Ralrato|Warranty3|1.0"), New XAttribute("ClassName", "ES_Warranty3")))
+        Directory.CreateDirectory(Path.Combine(moServer.DataFolder, "ssrs", ReportFolder))
+        File.WriteAllText(Path.Combine(moServer.DataFolder, "ssrs", ReportFolder, "Warranty Information"), "report")
+    End Sub
+
+    Private Shared Function Prop(ByVal sName As String, ByVal sValueName As String, ByVal sValue As String) As XElement
+        Return New XElement("object", New XAttribute("PropertyName", sName), New XAttribute(sValueName, sValue))
+    End Function
+
+    Private Shared Sub WriteClass(ByVal sFolder As String, ByVal sClass As String, ParamArray oInstances() As XElement)
+        Directory.CreateDirectory(sFolder)
+        Dim oClass As New XElement("class", New XAttribute("name", sClass), oInstances)
+        oClass.Save(Path.Combine(sFolder, sClass & ".xml"))
+    End Sub
+
+    Private Shared Sub SetSiteType(ByVal iType As Integer)
+        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
+            oKey.SetValue("Type", iType)
+        End Using
+    End Sub
+
+    Private Sub SetSite(ByVal sVersion As String, ByVal sBuild As String, ByVal bFeatureExtension As Boolean)
+        WriteClass(msSite, "SMS_Site", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("Version", sVersion), New XAttribute("BuildNumber", sBuild)))
+        File.Delete(Path.Combine(msSite, "SMS_FeatureExtension.xml"))
+        If bFeatureExtension Then WriteClass(msSite, "SMS_FeatureExtension", New XElement("instance", New XAttribute("FeatureId", "1D4E9459-1A0C-4A8F-8F47-4010AAA8F9FC"), New XAttribute("IsExposed", "1")))
+    End Sub
+
+    Private Function RunUninstall(ByVal sArgs As String) As String
+        RunProgram(Path.Combine(BinDir, "WIRUninstall.exe"), sArgs, msDir, msRepository)
+        Return File.ReadAllText(Path.Combine(msDir, "WIR_Uninstall.log"))
+    End Function
+
+    Private ReadOnly Property ReportsExist As Boolean
+        Get
+            Return Directory.Exists(Path.Combine(moServer.DataFolder, "ssrs", ReportFolder))
+        End Get
+    End Property
+
+    Private Function Stored(ByVal sClass As String) As Integer
+        Return XElement.Load(Path.Combine(msSite, sClass & ".xml")).Elements("instance").Count()
+    End Function
+
+    ''' <summary>Runs the uninstaller's Main here, answering its message boxes and clicking Uninstall.</summary>
+    Private miProgress As Integer
+
+    Private Function RunWindow(ByVal bInventory As Boolean, ByVal bReports As Boolean, ByVal bPackage As Boolean) As List(Of String)
+        Environment.SetEnvironmentVariable("WMI_REPOSITORY", msRepository)
+        Dim oTexts As New List(Of String)
+        Dim iSeen As Integer = 0
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick,
+            Sub()
+                Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name.Contains("MessageBox"))
+                Dim f As WIR_Uninstall.frmMain = WIR_Uninstall.My.MyProject.Forms.frmMain
+                If oBox IsNot Nothing Then
+                    oTexts.Add(String.Join("|", oBox.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(oBox)))))
+                    miProgress = f.prgUninstall.Value
+                    oBox.DialogResult = DialogResult.OK
+                ElseIf iSeen = 0 AndAlso f.Visible Then
+                    iSeen = 1
+                    f.chkInventory.Checked = bInventory
+                    f.chkReports.Checked = bReports
+                    f.chkPkg.Checked = bPackage
+                    f.BeginInvoke(New Action(AddressOf f.btnUninstall.PerformClick))
+                End If
+            End Sub
+        oTimer.Start()
+        WIR_Uninstall.Uninstall.Main()
+        oTimer.Stop()
+        Environment.SetEnvironmentVariable("WMI_REPOSITORY", Nothing)
+        Return oTexts
+    End Function
+
+    <Fact>
+    Public Sub Window_RemovesTheCheckedItems_AndSaysCompleted()
+        Dim oTexts = RunWindow(True, True, True)
+        Assert.Contains(oTexts, Function(s) s.Contains("Uninstall Completed."))
+        Assert.False(ReportsExist)
+        Assert.Equal(0, Stored("SMS_Package"))
+        Assert.Equal(0, Stored("SMS_InventoryClass"))
+        Assert.True(miProgress > 0)
+    End Sub
+
+    <Fact>
+    Public Sub Window_ReportingPointDown_SaysSo_AndStillRemovesTheRest()
+        File.Delete(Path.Combine(msSite, "SMS_SCI_SysResUse.xml"))
+        WriteClass(msSite, "SMS_SCI_SysResUse", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
+            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("REPORTSERVERURI", "Value2", "http://127.0.0.1:" & FreePort() & "/ReportServer"))))
+        Dim oTexts = RunWindow(True, True, False)
+        Assert.Contains(oTexts, Function(s) s.Contains("Unable to connect to SSRS"))
+        Assert.True(ReportsExist)
+        Assert.Equal(0, Stored("SMS_InventoryClass"))
+        Assert.Equal(1, Stored("SMS_Package"))
+    End Sub
+
+    <Fact>
+    Public Sub Silent_RemovesReportsAndInventoryClass_KeepsThePackage_AndLogsWhatItRead()
+        Dim sLog As String = RunUninstall("/SILENT")
+        Assert.False(ReportsExist)
+        Assert.Equal(0, Stored("SMS_InventoryClass"))
+        Assert.Equal(1, Stored("SMS_Package"))
+        Assert.Contains("XML File Version: 3.5", sLog)
+        Assert.Contains("XML File Report: Warranty Information", sLog)
+        Assert.Contains("Base folder: ConfigMgr_ABC", sLog)
+        Assert.Contains("SRS Report Server: RPSERVER", sLog)
+        Assert.Contains("Report Server URI: http://127.0.0.1:" & moServer.Port & "/ReportServer", sLog)
+    End Sub
+
+    <Fact>
+    Public Sub NotASiteServer_LogsIt_AndRemovesNothing()
+        SetSiteType(2)
+        Try
+            Dim sLog As String = RunUninstall("/SILENT")
+            Assert.Contains("Not a SMS site Server", sLog)
+            Assert.True(ReportsExist)
+            Assert.Equal(1, Stored("SMS_InventoryClass"))
+        Finally
+            SetSiteType(1)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DetermineSCCMVersion_Branches()
+        File.Delete(Path.Combine(msSite, "SMS_SCI_SysResUse.xml"))
+        SetSite("4.00.6487.2000", "6487", False)
+        Assert.Contains("This is:CM07", RunUninstall("/SILENT"))
+        SetSite("5.00.7711.0000", "7711", False)
+        Assert.Contains("This is:CM12", RunUninstall("/SILENT"))
+        SetSite("5.00.7958.1000", "7958", False)
+        Assert.Contains("This is:CM12R2", RunUninstall("/SILENT"))
+        SetSite("5.00.8239.1000", "8239", True)
+        Assert.Contains("This is:CM12R2", RunUninstall("/SILENT"))
+        SetSite("5.00.8790.1000", "8790", True)
+        Assert.Contains("This is:CM16", RunUninstall("/SILENT"))
+    End Sub
+
+End Class
