@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports WarrantyInformationReporting.My
 
@@ -47,33 +46,6 @@ Public Class ClientLookupTests
 
     Private Function RequestCount() As Integer
         Return moServer.Requests.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length
-    End Function
-
-    ''' <summary>
-    ''' Runs oAction while a timer answers each message box with oAnswer and then runs the next
-    ''' step; returns the texts of the message boxes.
-    ''' </summary>
-    Private Function WithMessageBoxes(ByVal oAnswer As DialogResult, ByVal oAction As Action, ParamArray oSteps() As Action) As List(Of String)
-        Dim oTexts As New List(Of String)
-        Dim iStep As Integer = 0
-        Dim oTimer As New Timer With {.Interval = 300}
-        AddHandler oTimer.Tick,
-            Sub()
-                Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name.Contains("MessageBox"))
-                If oBox IsNot Nothing Then
-                    oTexts.Add(String.Join("|", oBox.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(oBox)))))
-                    oBox.DialogResult = oAnswer
-                ElseIf iStep < oSteps.Length Then
-                    iStep += 1
-                    oSteps(iStep - 1)()
-                Else
-                    oTimer.Stop()
-                End If
-            End Sub
-        oTimer.Start()
-        oAction()
-        oTimer.Stop()
-        Return oTexts
     End Function
 
     <Fact>

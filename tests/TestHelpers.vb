@@ -1,4 +1,5 @@
 Imports System.Configuration
+Imports System.Windows.Forms
 Imports System.Net
 Imports System.Net.Sockets
 
@@ -101,6 +102,33 @@ Module TestHelpers
 
     Public Function ReadLog(ByVal sDir As String) As String
         Return File.ReadAllText(Path.Combine(sDir, "WIRv3.log"))
+    End Function
+
+    ''' <summary>
+    ''' Runs oAction while a timer answers each message box with oAnswer and then runs the next
+    ''' step; returns the texts of the message boxes.
+    ''' </summary>
+    Public Function WithMessageBoxes(ByVal oAnswer As DialogResult, ByVal oAction As Action, ParamArray oSteps() As Action) As List(Of String)
+        Dim oTexts As New List(Of String)
+        Dim iStep As Integer = 0
+        Dim oTimer As New Timer With {.Interval = 300}
+        AddHandler oTimer.Tick,
+            Sub()
+                Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name.Contains("MessageBox"))
+                If oBox IsNot Nothing Then
+                    oTexts.Add(String.Join("|", oBox.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(oBox)))))
+                    oBox.DialogResult = oAnswer
+                ElseIf iStep < oSteps.Length Then
+                    iStep += 1
+                    oSteps(iStep - 1)()
+                Else
+                    oTimer.Stop()
+                End If
+            End Sub
+        oTimer.Start()
+        oAction()
+        oTimer.Stop()
+        Return oTexts
     End Function
 
     Public Function FreePort() As Integer

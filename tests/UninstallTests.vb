@@ -68,36 +68,22 @@ Public Class UninstallTests
         Return XElement.Load(Path.Combine(msSite, sClass & ".xml")).Elements("instance").Count()
     End Function
 
-    ''' <summary>Runs the uninstaller's Main here, answering its message boxes and clicking Uninstall.</summary>
-    Private miProgress As Integer
-
+    ''' <summary>Runs the uninstaller's Main here, clicking Uninstall and answering its message boxes.</summary>
     Private Function RunWindow(ByVal bInventory As Boolean, ByVal bReports As Boolean, ByVal bPackage As Boolean) As List(Of String)
         Environment.SetEnvironmentVariable("WMI_REPOSITORY", msRepository)
-        Dim oTexts As New List(Of String)
-        Dim iSeen As Integer = 0
-        Dim oTimer As New Timer With {.Interval = 300}
-        AddHandler oTimer.Tick,
+        Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf WIR_Uninstall.Uninstall.Main,
             Sub()
-                Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name.Contains("MessageBox"))
-                Dim f As WIR_Uninstall.frmMain = WIR_Uninstall.My.MyProject.Forms.frmMain
-                If oBox IsNot Nothing Then
-                    oTexts.Add(String.Join("|", oBox.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(oBox)))))
-                    miProgress = f.prgUninstall.Value
-                    oBox.DialogResult = DialogResult.OK
-                ElseIf iSeen = 0 AndAlso f.Visible Then
-                    iSeen = 1
-                    f.chkInventory.Checked = bInventory
-                    f.chkReports.Checked = bReports
-                    f.chkPkg.Checked = bPackage
-                    f.BeginInvoke(New Action(AddressOf f.btnUninstall.PerformClick))
-                End If
-            End Sub
-        oTimer.Start()
-        WIR_Uninstall.Uninstall.Main()
-        oTimer.Stop()
+                moWindow = WIR_Uninstall.My.MyProject.Forms.frmMain
+                moWindow.chkInventory.Checked = bInventory
+                moWindow.chkReports.Checked = bReports
+                moWindow.chkPkg.Checked = bPackage
+                moWindow.BeginInvoke(New Action(AddressOf moWindow.btnUninstall.PerformClick))
+            End Sub)
         Environment.SetEnvironmentVariable("WMI_REPOSITORY", Nothing)
         Return oTexts
     End Function
+
+    Private moWindow As WIR_Uninstall.frmMain
 
     <Fact>
     Public Sub Window_RemovesTheCheckedItems_AndSaysCompleted()
@@ -106,7 +92,7 @@ Public Class UninstallTests
         Assert.False(ReportsExist)
         Assert.Equal(0, Stored("SMS_Package"))
         Assert.Equal(0, Stored("SMS_InventoryClass"))
-        Assert.True(miProgress > 0)
+        Assert.True(moWindow.prgUninstall.Value > 0)
     End Sub
 
     <Fact>
