@@ -111,13 +111,17 @@ Module TestHelpers
     Public Function WithMessageBoxes(ByVal oAnswer As DialogResult, ByVal oAction As Action, ParamArray oSteps() As Action) As List(Of String)
         Dim oTexts As New List(Of String)
         Dim iStep As Integer = 0
+        Dim iQuiet As Integer = 0
         Dim oTimer As New Timer With {.Interval = 300}
         AddHandler oTimer.Tick,
             Sub()
                 Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name.Contains("MessageBox"))
+                iQuiet = If(oBox Is Nothing, iQuiet + 1, 0)
                 If oBox IsNot Nothing Then
                     oTexts.Add(String.Join("|", oBox.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(oBox)))))
                     oBox.DialogResult = oAnswer
+                ElseIf iQuiet < 2 Then
+                    ' A step waits for a second quiet tick, so a message box still opening is answered first.
                 ElseIf iStep < oSteps.Length Then
                     iStep += 1
                     oSteps(iStep - 1)()
