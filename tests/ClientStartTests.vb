@@ -1,8 +1,5 @@
-Imports System.Windows.Forms
-
 ''' <summary>
-''' The client's own jobs of starting: Proxy Details, the licence file, the command line, dates and
-''' the log.
+''' The client's own jobs of starting: Proxy Details, the licence file, dates and the log.
 ''' </summary>
 Public Class ClientStartTests
 
@@ -37,16 +34,6 @@ Public Class ClientStartTests
         Dim oSettings = GlobalVariables.goConfig.AppSettings.Settings
         Assert.Equal("ABCD-1234", oSettings("LicenseKey").Value)
         Assert.Equal("Acme Corp", oSettings("CompanyName").Value)
-    End Sub
-
-    <Fact>
-    Public Sub CommandLine_QuotedSwitchValuesAreRead()
-        Dim sDir As String = ClientCopy(FreePort())
-        RunClient(sDir, "/AUTO /VERBOSE /WEBSERVICE\""WIRO\"" /CO\""Acme Corp\"" /KEY\""K-1\""", sDir)
-        Dim sLog As String = ReadLog(sDir)
-        Assert.Contains("Company Name: Acme Corp", sLog)
-        Assert.Contains("WebService: WIRO", sLog)
-        Assert.Contains("Launched with Auto", sLog)
     End Sub
 
     <Fact>

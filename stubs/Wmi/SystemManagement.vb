@@ -76,12 +76,6 @@ Namespace System.Management
             moItems = oItems.Select(Function(o) New ManagementObject(CType(o, SWbemObject))).ToList()
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return moItems.Count
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return moItems.GetEnumerator()
         End Function

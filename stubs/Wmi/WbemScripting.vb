@@ -22,7 +22,6 @@ Namespace WbemScripting
 
     Public Class SWbemSecurity
         Public Property AuthenticationLevel As Integer
-        Public Property ImpersonationLevel As Integer
     End Class
 
     Public Class SWbemServices
@@ -56,11 +55,11 @@ Namespace WbemScripting
             Return Query(Host, [Namespace], strQuery)
         End Function
 
-        Public Function InstancesOf(ByVal strClass As String, Optional ByVal iFlags As Integer = 0) As List(Of Object)
+        Public Function InstancesOf(ByVal strClass As String) As List(Of Object)
             Return Query(Host, [Namespace], "select * from " & strClass)
         End Function
 
-        Public Function SubclassesOf(Optional ByVal strSuperclass As String = "", Optional ByVal iFlags As Integer = 0) As List(Of Object)
+        Public Function SubclassesOf() As List(Of Object)
             Dim oList As New List(Of Object)
             If Directory.Exists(Folder) Then
                 For Each sFile As String In Directory.GetFiles(Folder, "*.xml")
@@ -245,7 +244,7 @@ Namespace WbemScripting
         End Sub
 
         ''' <summary>Adds a property definition (name and CIM type) to a class.</summary>
-        Public Function Add(ByVal strName As String, ByVal iCimType As Integer, Optional ByVal bIsArray As Boolean = False) As SWbemProperty
+        Public Function Add(ByVal strName As String, ByVal iCimType As Integer) As SWbemProperty
             moOwner.E.Add(New XElement("property", New XAttribute("name", strName), New XAttribute("cimtype", iCimType)))
             Return Item(strName)
         End Function
@@ -266,15 +265,6 @@ Namespace WbemScripting
             Name = sName
         End Sub
 
-        Public Property Value As Object
-            Get
-                Return moOwner.GetValue(Name)
-            End Get
-            Set(ByVal v As Object)
-                moOwner.SetValue(Name, v)
-            End Set
-        End Property
-
         Public ReadOnly Property Qualifiers_ As SWbemQualifierSet
             Get
                 Return New SWbemQualifierSet(Me, moOwner)
@@ -292,7 +282,7 @@ Namespace WbemScripting
         End Sub
 
         ''' <summary>Sets a qualifier (such as key) on the property's definition in its class.</summary>
-        Public Sub Add(ByVal strName As String, ByVal vVal As Object, Optional ByVal bPropagatesToSubclass As Boolean = True, Optional ByVal bPropagatesToInstance As Boolean = True, Optional ByVal bOverridable As Boolean = True)
+        Public Sub Add(ByVal strName As String, ByVal vVal As Object)
             Dim oDefinition As XElement = moOwner.E.Elements("property").First(Function(p) String.Equals(p.@name, moProperty.Name, StringComparison.OrdinalIgnoreCase))
             oDefinition.SetAttributeValue(strName.ToLowerInvariant(), Convert.ToString(vVal, CultureInfo.InvariantCulture))
         End Sub
@@ -302,7 +292,7 @@ Namespace WbemScripting
     Public Class SWbemDateTime
         Private mdValue As DateTime
 
-        Public Sub SetVarDate(ByVal dVarDate As Object, Optional ByVal bIsLocal As Boolean = True)
+        Public Sub SetVarDate(ByVal dVarDate As Object)
             mdValue = CDate(dVarDate)
         End Sub
 
@@ -328,9 +318,9 @@ End Namespace
 
 ''' <summary>GetObject("winmgmts:[{...}!]\\host\namespace[:Class]") on the stand-in; other paths go to Visual Basic's.</summary>
 Public Module WmiGetObject
-    Public Function GetObject(Optional ByVal PathName As String = Nothing, Optional ByVal [Class] As String = Nothing) As Object
-        If PathName Is Nothing OrElse Not PathName.StartsWith("winmgmts:", StringComparison.OrdinalIgnoreCase) Then
-            Return Interaction.GetObject(PathName, [Class])
+    Public Function GetObject(ByVal PathName As String) As Object
+        If Not PathName.StartsWith("winmgmts:", StringComparison.OrdinalIgnoreCase) Then
+            Return Interaction.GetObject(PathName)
         End If
         Dim sPath As String = PathName.Substring(9)
         If sPath.Contains("!") Then sPath = sPath.Substring(sPath.IndexOf("!"c) + 1)

@@ -47,4 +47,22 @@ Namespace com
         Public sSecondModel As String
     End Class
 
+    ''' <summary>
+    ''' The SOAP client behind each reference's WIRE_Service, which gives it its own request and
+    ''' answer classes and the config key holding its address.
+    ''' </summary>
+    <System.Web.Services.WebServiceBindingAttribute(Name:="WIRE_Service", [Namespace]:="http://tempuri.org/")> _
+    Public Class WIREServiceBase(Of TInput, TOutput)
+        Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
+
+        Protected Sub New(ByVal sUrlSetting As String)
+            Me.Url = goConfig.AppSettings.Settings(sUrlSetting).Value
+        End Sub
+
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/GetWarrantyData", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)> _
+        Public Function GetWarrantyData(ByVal input As TInput) As TOutput
+            Return CType(Me.Invoke("GetWarrantyData", New Object() {input})(0), TOutput)
+        End Function
+    End Class
+
 End Namespace

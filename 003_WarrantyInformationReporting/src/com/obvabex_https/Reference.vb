@@ -15,18 +15,12 @@ Namespace com.obvabex_https
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.6.1055.0")>  _
     Public Delegate Sub GetWarrantyDataCompletedEventHandler(ByVal sender As Object, ByVal e As GetWarrantyDataCompletedEventArgs)
 
-    <System.Web.Services.WebServiceBindingAttribute(Name:="WIRE_Service", [Namespace]:="http://tempuri.org/")> _
     Public Class WIRE_Service
-        Inherits SoapHttpClientProtocol
+        Inherits WIREServiceBase(Of WIREInputData, WIREOutputData)
 
         Public Sub New()
-            Me.Url = goConfig.AppSettings.Settings("WarrantyInformationReporting_com_obvabex_https_WIRE_Service").Value
+            MyBase.New("WarrantyInformationReporting_com_obvabex_https_WIRE_Service")
         End Sub
-
-        <SoapDocumentMethodAttribute("http://tempuri.org/GetWarrantyData", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _
-        Public Function GetWarrantyData(ByVal input As WIREInputData) As WIREOutputData
-            Return CType(Me.Invoke("GetWarrantyData", New Object() {input})(0), WIREOutputData)
-        End Function
     End Class
 
     Public Class WIREInputData
