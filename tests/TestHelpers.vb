@@ -2,6 +2,7 @@ Imports System.Configuration
 Imports System.Windows.Forms
 Imports System.Net
 Imports System.Net.Sockets
+Imports Microsoft.Win32
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -134,6 +135,45 @@ Module TestHelpers
         oTimer.Stop()
         Return oTexts
     End Function
+
+    ''' <summary>
+    ''' A site server: its type in the registry, and site ABC (CM16, its database, a reporting point at
+    ''' each URI) in the repository; returns the site's folder.
+    ''' </summary>
+    Public Function SeedSite(ByVal sRepository As String, ParamArray sReportServerURIs() As String) As String
+        SetSiteType(1)
+        Dim sSms As String = Path.Combine(sRepository, Environment.MachineName, "root", "sms")
+        Dim sSite As String = Path.Combine(sSms, "site_abc")
+        WriteClass(sSms, "SMS_ProviderLocation", New XElement("instance", New XAttribute("Machine", Environment.MachineName), New XAttribute("SiteCode", "ABC"), New XAttribute("ProviderForLocalSite", "True")))
+        SetSite(sSite, "5.00.8790.1000", "8790", True)
+        WriteClass(sSite, "SMS_SCI_SiteDefinition", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("SQLServerName", "SQL01.contoso.com"), New XAttribute("SQLDatabaseName", "CM_ABC")))
+        WriteClass(sSite, "SMS_SCI_SysResUse", sReportServerURIs.Select(Function(sURI) New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
+            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("SERVER REMOTE NAME", "Value1", "RPSERVER"), Prop("REPORTSERVERURI", "Value2", sURI)))).ToArray())
+        Return sSite
+    End Function
+
+    Public Function Prop(ByVal sName As String, ByVal sValueName As String, ByVal sValue As String) As XElement
+        Return New XElement("object", New XAttribute("PropertyName", sName), New XAttribute(sValueName, sValue))
+    End Function
+
+    Public Sub WriteClass(ByVal sFolder As String, ByVal sClass As String, ParamArray oInstances() As XElement)
+        Directory.CreateDirectory(sFolder)
+        Dim oClass As New XElement("class", New XAttribute("name", sClass), oInstances)
+        oClass.Save(Path.Combine(sFolder, sClass & ".xml"))
+    End Sub
+
+    Public Sub SetSiteType(ByVal iType As Integer)
+        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
+            oKey.SetValue("Type", iType)
+        End Using
+    End Sub
+
+    ''' <summary>The site's version and build, and whether the current-branch feature is exposed.</summary>
+    Public Sub SetSite(ByVal sSite As String, ByVal sVersion As String, ByVal sBuild As String, ByVal bFeatureExtension As Boolean)
+        WriteClass(sSite, "SMS_Site", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("Version", sVersion), New XAttribute("BuildNumber", sBuild)))
+        File.Delete(Path.Combine(sSite, "SMS_FeatureExtension.xml"))
+        If bFeatureExtension Then WriteClass(sSite, "SMS_FeatureExtension", New XElement("instance", New XAttribute("FeatureId", "1D4E9459-1A0C-4A8F-8F47-4010AAA8F9FC"), New XAttribute("IsExposed", "1")))
+    End Sub
 
     Public Function FreePort() As Integer
         Dim oListener As New TcpListener(IPAddress.Loopback, 0)

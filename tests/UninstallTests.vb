@@ -1,5 +1,4 @@
 Imports System.Windows.Forms
-Imports Microsoft.Win32
 
 ''' <summary>
 ''' The uninstaller's jobs on a seeded site (registry, WMI repository, the stand-in server's SSRS
@@ -16,41 +15,11 @@ Public Class UninstallTests
 
     Public Sub New(ByVal oServer As StandInServerFixture)
         moServer = oServer
-        SetSiteType(1)
-        Dim sSms As String = Path.Combine(msRepository, Environment.MachineName, "root", "sms")
-        msSite = Path.Combine(sSms, "site_abc")
-        Directory.CreateDirectory(msSite)
-        WriteClass(sSms, "SMS_ProviderLocation", New XElement("instance", New XAttribute("Machine", Environment.MachineName), New XAttribute("SiteCode", "ABC"), New XAttribute("ProviderForLocalSite", "True")))
-        SetSite("5.00.8790.1000", "8790", True)
-        WriteClass(msSite, "SMS_SCI_SysResUse", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
-            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("SERVER REMOTE NAME", "Value1", "RPSERVER"),
-                         Prop("REPORTSERVERURI", "Value2", "http://127.0.0.1:" & oServer.Port & "/ReportServer"))))
+        msSite = SeedSite(msRepository, "http://127.0.0.1:" & oServer.Port & "/ReportServer")
         WriteClass(msSite, "SMS_Package", New XElement("instance", New XAttribute("PackageID", "ABC00001"), New XAttribute("Name", "Warranty Information Reporting")))
         WriteClass(msSite, "SMS_InventoryClass", New XElement("instance", New XAttribute("SMSClassID", "Ralrato|Warranty3|1.0"), New XAttribute("ClassName", "ES_Warranty3")))
         Directory.CreateDirectory(Path.Combine(moServer.DataFolder, "ssrs", ReportFolder))
         File.WriteAllText(Path.Combine(moServer.DataFolder, "ssrs", ReportFolder, "Warranty Information"), "report")
-    End Sub
-
-    Private Shared Function Prop(ByVal sName As String, ByVal sValueName As String, ByVal sValue As String) As XElement
-        Return New XElement("object", New XAttribute("PropertyName", sName), New XAttribute(sValueName, sValue))
-    End Function
-
-    Private Shared Sub WriteClass(ByVal sFolder As String, ByVal sClass As String, ParamArray oInstances() As XElement)
-        Directory.CreateDirectory(sFolder)
-        Dim oClass As New XElement("class", New XAttribute("name", sClass), oInstances)
-        oClass.Save(Path.Combine(sFolder, sClass & ".xml"))
-    End Sub
-
-    Private Shared Sub SetSiteType(ByVal iType As Integer)
-        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
-            oKey.SetValue("Type", iType)
-        End Using
-    End Sub
-
-    Private Sub SetSite(ByVal sVersion As String, ByVal sBuild As String, ByVal bFeatureExtension As Boolean)
-        WriteClass(msSite, "SMS_Site", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("Version", sVersion), New XAttribute("BuildNumber", sBuild)))
-        File.Delete(Path.Combine(msSite, "SMS_FeatureExtension.xml"))
-        If bFeatureExtension Then WriteClass(msSite, "SMS_FeatureExtension", New XElement("instance", New XAttribute("FeatureId", "1D4E9459-1A0C-4A8F-8F47-4010AAA8F9FC"), New XAttribute("IsExposed", "1")))
     End Sub
 
     Private Function RunUninstall(ByVal sArgs As String) As String
@@ -97,9 +66,7 @@ Public Class UninstallTests
 
     <Fact>
     Public Sub Window_ReportingPointDown_SaysSo_AndStillRemovesTheRest()
-        File.Delete(Path.Combine(msSite, "SMS_SCI_SysResUse.xml"))
-        WriteClass(msSite, "SMS_SCI_SysResUse", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
-            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("REPORTSERVERURI", "Value2", "http://127.0.0.1:" & FreePort() & "/ReportServer"))))
+        SeedSite(msRepository, "http://127.0.0.1:" & FreePort() & "/ReportServer")
         Dim oTexts = RunWindow(True, True, False)
         Assert.Contains(oTexts, Function(s) s.Contains("Unable to connect to SSRS"))
         Assert.True(ReportsExist)
@@ -136,15 +103,15 @@ Public Class UninstallTests
     <Fact>
     Public Sub DetermineSCCMVersion_Branches()
         File.Delete(Path.Combine(msSite, "SMS_SCI_SysResUse.xml"))
-        SetSite("4.00.6487.2000", "6487", False)
+        SetSite(msSite, "4.00.6487.2000", "6487", False)
         Assert.Contains("This is:CM07", RunUninstall("/SILENT"))
-        SetSite("5.00.7711.0000", "7711", False)
+        SetSite(msSite, "5.00.7711.0000", "7711", False)
         Assert.Contains("This is:CM12", RunUninstall("/SILENT"))
-        SetSite("5.00.7958.1000", "7958", False)
+        SetSite(msSite, "5.00.7958.1000", "7958", False)
         Assert.Contains("This is:CM12R2", RunUninstall("/SILENT"))
-        SetSite("5.00.8239.1000", "8239", True)
+        SetSite(msSite, "5.00.8239.1000", "8239", True)
         Assert.Contains("This is:CM12R2", RunUninstall("/SILENT"))
-        SetSite("5.00.8790.1000", "8790", True)
+        SetSite(msSite, "5.00.8790.1000", "8790", True)
         Assert.Contains("This is:CM16", RunUninstall("/SILENT"))
     End Sub
 

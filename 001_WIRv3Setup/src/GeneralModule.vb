@@ -115,8 +115,8 @@ Module GeneralModule
         PathLength = Tmppath.Length
 
         'Remove the temp file name from Tmppath
-        Do Until CurrentChar = "\" Or PathLength = 1
-            ' The PathLength = 1 bound ends the loop on a path with no backslash instead of
+        Do Until CurrentChar = Path.DirectorySeparatorChar Or PathLength = 1
+            ' The PathLength = 1 bound ends the loop on a path with no separator instead of
             ' running past the start.
             PathLength -= 1
             CurrentChar = Tmppath.Substring(PathLength, 1)

@@ -1,7 +1,9 @@
 ' STAND-IN: a small HTTP server on 127.0.0.1 answering, in place of the maker's servers, the warranty
-' services WIRE and WIRO (GetWarrantyData), and in place of SQL Server Reporting Services its
-' ReportService2010 endpoint (/ReportServer/ReportService2010.asmx), whose catalogue is the folder
-' ssrs in the data folder. Not the real services.
+' services WIRE and WIRO (GetWarrantyData), the licence service ES_Info (ValidLK, which refuses
+' every key) and the telemetry service ralratodownloads (AddSetupData, recorded), and in place of
+' SQL Server Reporting Services its ReportService2010 endpoint
+' (/ReportServer/ReportService2010.asmx), whose catalogue is the folder ssrs in the data folder.
+' Not the real services.
 '
 '   mono StandInServer.exe <port> <data folder>
 '
@@ -57,6 +59,11 @@ Module Server
                 Reply(oContext, 200, Envelope(GetWarrantyData(sPath, oCall)))
             Case "REPORTSERVER"
                 Reply(oContext, 200, Envelope(ReportServer(oCall)))
+            Case "ES_INFO"
+                ' The licence service refuses every key.
+                Reply(oContext, 200, Envelope(Recorded(sPath, oCall, "Invalid")))
+            Case "RALRATODOWNLOADS"
+                Reply(oContext, 200, Envelope(Recorded(sPath, oCall, "Received")))
             Case Else
                 Throw New Exception("Unknown service: " & sPath)
         End Select
@@ -96,6 +103,15 @@ Module Server
         End If
         Return New XElement(TempUri + "GetWarrantyDataResponse",
                             New XElement(TempUri + "GetWarrantyDataResult", oAnswer.Select(Function(kv) New XElement(TempUri + kv.Key, kv.Value))))
+    End Function
+
+    ''' <summary>
+    ''' Logs a call with the values it sends and answers it with sResult.
+    ''' </summary>
+    Private Function Recorded(ByVal sPath As String, ByVal oCall As XElement, ByVal sResult As String) As XElement
+        Dim sMethod As String = oCall.Name.LocalName
+        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), sPath & " " & sMethod & " " & String.Join(" ", oCall.Descendants().Where(Function(e) Not e.HasElements).Select(Function(e) e.Name.LocalName & "=" & e.Value)) & vbLf)
+        Return New XElement(TempUri + (sMethod & "Response"), New XElement(TempUri + (sMethod & "Result"), sResult))
     End Function
 
     ''' <summary>

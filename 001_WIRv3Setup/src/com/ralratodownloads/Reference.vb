@@ -10,6 +10,24 @@ Imports System.Xml.Serialization
 
 Namespace WIRv3Setup.com.ralratodownloads
     
+    ''' <summary>
+    ''' The telemetry service's client: AddSetupData takes what a setup knows. Its address is the
+    ''' config key WIRv3Setup_com_ralratodownloads_SetupDataService.
+    ''' </summary>
+    <System.Web.Services.WebServiceBindingAttribute(Name:="SetupDataServiceSoap", [Namespace]:="http://tempuri.org/")>  _
+    Public Class SetupDataService
+        Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
+        
+        Public Sub New()
+            Me.Url = goConfig.AppSettings.Settings("WIRv3Setup_com_ralratodownloads_SetupDataService").Value
+        End Sub
+        
+        <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/AddSetupData", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+        Public Function AddSetupData(ByVal sCompany As String, ByVal sVersion As String, ByVal sCMVersion As String) As String
+            Return CType(Me.Invoke("AddSetupData", New Object() {sCompany, sVersion, sCMVersion})(0),String)
+        End Function
+    End Class
+    
     '''<remarks/>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.3752.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _

@@ -1,0 +1,283 @@
+Imports System.Configuration
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports G = WIRv3Setup.GlobalVariables
+
+''' <summary>
+''' The setup wizard's pages, run in this process on a seeded site against the stand-in server: the
+''' licence page, then, behind the licence check, the later pages and RunSetup.
+''' </summary>
+Public Class SetupTests
+    Implements IClassFixture(Of StandInServerFixture), IDisposable
+
+    Private Shared ReadOnly SetupDir As String = Path.GetFullPath(Path.Combine(BinDir, "..", "..", "..", "..", "001_WIRv3Setup", "src", "bin", "Debug", "net48"))
+    Private ReadOnly moServer As StandInServerFixture
+    Private ReadOnly msRepository As String = NewTempDir()
+    Private ReadOnly msSite As String
+    Private ReadOnly msDir As String = NewTempDir()
+    Private ReadOnly moForm As WIRv3Setup.frmMain
+
+    Public Sub New(ByVal oServer As StandInServerFixture)
+        moServer = oServer
+        msSite = SeedSite(msRepository, ReportServer(oServer.Port))
+        Environment.SetEnvironmentVariable("WMI_REPOSITORY", msRepository)
+        Dim sConfig As String = Path.Combine(msDir, "WIRv3Setup.exe.config")
+        File.WriteAllText(sConfig, File.ReadAllText(Path.Combine(SetupDir, "WIRv3Setup.exe.config")).Replace(":8731/", ":" & oServer.Port & "/"))
+        G.goConfig = ConfigurationManager.OpenMappedExeConfiguration(New ExeConfigurationFileMap With {.ExeConfigFilename = sConfig}, ConfigurationUserLevel.None)
+        G.gsLogFileName = Path.Combine(msDir, "WIRv3_Setup.log")
+        G.gsCommandLine = ""
+        G.gbTrack = True
+        G.gbProxy = False
+        G.gsSCCMVer = ""
+        G.gsSMSDefMof = Nothing
+        moForm = Global.My.MyProject.Forms.frmMain
+        moForm.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        moForm.Close()
+        Environment.SetEnvironmentVariable("WMI_REPOSITORY", Nothing)
+    End Sub
+
+    Private Shared Function ReportServer(ByVal iPort As Integer) As String
+        Return "http://127.0.0.1:" & iPort & "/ReportServer"
+    End Function
+
+    Private Shared Sub CallPrivate(ByVal oType As Type, ByVal oTarget As Object, ByVal sMethod As String)
+        oType.GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance).Invoke(oTarget, Nothing)
+    End Sub
+
+    ''' <summary>Picks a file on the licence page as Browse does, clicks Next and answers Yes.</summary>
+    Private Function ImportLicence(ByVal sFile As String) As List(Of String)
+        moForm.txtKey.Text = sFile
+        moForm.cmdNext.Enabled = True
+        Return WithMessageBoxes(DialogResult.Yes, AddressOf moForm.cmdNext.PerformClick)
+    End Function
+
+    Private Function LicenceFile(ByVal sName As String) As String
+        Dim sFile As String = Path.Combine(msDir, sName)
+        File.WriteAllText(sFile, "CompanyName: Acme Corp" & vbCrLf & "LicenseKey: ABCDE-FGHIJ-KLMNO-PQRST-UVWXY-Z1234" & vbCrLf)
+        Return sFile
+    End Function
+
+    ''' <summary>
+    ''' Where a licence file the check accepts leads (AssignVariables, then LoadTracking and the
+    ''' telemetry page): the tries of the later pages begin here, behind the licence check. The
+    ''' setup's folder is the build's, not this runner's; the client's config is a copy.
+    ''' </summary>
+    Private Sub BehindTheLicenceCheck()
+        G.gsLicenseKey = "TEST-KEY"
+        G.gsCompanyName = "Acme Corp"
+        CallPrivate(GetType(WIRv3Setup.LicenseKeyModule), Nothing, "AssignVariables")
+        G.gsDIR = SetupDir
+        G.gsXMLFile = Path.Combine(SetupDir, "WIRv3.xml")
+        G.gsMSIDir = Path.Combine(msDir, "Client")
+        Directory.CreateDirectory(G.gsMSIDir)
+        File.Copy(Path.Combine(SetupDir, "Client", "WarrantyInformationReporting.exe.config"), Path.Combine(G.gsMSIDir, "WarrantyInformationReporting.exe.config"))
+        CallPrivate(GetType(WIRv3Setup.frmMain), moForm, "LoadTracking")
+        moForm.pnl0.Visible = False
+        moForm.pnl6.Visible = True
+    End Sub
+
+    ''' <summary>The options page's boxes, then its Next.</summary>
+    Private Function ChooseOptions(ByVal bReports As Boolean, ByVal bProxy As Boolean, Optional ByVal bNoRBAC As Boolean = False) As List(Of String)
+        moForm.btnNext6.PerformClick()
+        moForm.chkEditMof.Checked = False
+        moForm.chkReports.Checked = bReports
+        moForm.chkCreatePkg.Checked = False
+        moForm.chkProxy.Checked = bProxy
+        moForm.chkNoRBAC.Checked = bNoRBAC
+        Return WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext1.PerformClick)
+    End Function
+
+    Private ReadOnly Property Log As String
+        Get
+            Return File.ReadAllText(G.gsLogFileName)
+        End Get
+    End Property
+
+    <Fact>
+    Public Sub LicencePage_RefusesAFileThatIsNotLic_AndAKeyTheLicenceServiceRefuses()
+        Dim oTexts = ImportLicence(Path.Combine(msDir, "licence.txt"))
+        Assert.Contains(oTexts, Function(s) s.Contains("Invalid License File."))
+
+        oTexts = ImportLicence(LicenceFile("Acme.lic"))
+        Assert.Contains(oTexts, Function(s) s.Contains("Are you sure you would like to import this file?"))
+        Assert.Contains(oTexts, Function(s) s.Contains("License Key in License file is invalid."))
+        Assert.Contains("ValidLK CompanyName=Acme Corp LK=ABCDE-FGHIJ-KLMNO-PQRST-UVWXY-Z1234 Product=WIR", moServer.Requests)
+        Assert.False(moForm.pnl6.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub LicencePage_LicenceServiceUnreachable_TheLocalCheckRefusesAKeyNotMadeForTheCompany()
+        G.goConfig.AppSettings.Settings("WIRv3Setup_ES_Info_ESInfo").Value = "http://127.0.0.1:" & FreePort() & "/ES_Info/ESInfo.svc"
+        Dim oTexts = ImportLicence(LicenceFile("Offline.lic"))
+        Assert.Contains(oTexts, Function(s) s.Contains("The License Key entered does not match your inputted Company Name."))
+        Assert.Contains(oTexts, Function(s) s.Contains("License Key in License file is invalid."))
+        Assert.Contains("License Key File is incorrect", Log)
+        Assert.Equal("", G.goConfig.AppSettings.Settings("LicenseKey").Value)
+        Assert.False(moForm.pnl6.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub TelemetryPage_ShowsTheDisclosure_NextWritesTheChoice_AndNothingIsSentWithoutConsent()
+        BehindTheLicenceCheck()
+        Assert.Contains("Diagnostic and Usage Data", moForm.rtbText.Text)
+        moForm.chkTrack.Checked = False
+        Dim iSent As Integer = moServer.Requests.Length
+        ChooseOptions(False, False)
+        Using oKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Ralrato\Warranty Information Reporting")
+            Assert.Equal("TEST-KEY", oKey.GetValue("LicenseKey"))
+            Assert.Equal("Acme Corp", oKey.GetValue("CompanyName"))
+            Assert.Equal("False", oKey.GetValue("Telemetry"))
+        End Using
+        Assert.True(moForm.pnl5.Visible)
+        Assert.DoesNotContain("AddSetupData", moServer.Requests.Substring(iSent))
+    End Sub
+
+    <Fact>
+    Public Sub OptionsPage_ShowsTheVersionFound_AndThatTheSiteHasAReportingPoint()
+        BehindTheLicenceCheck()
+        moForm.btnNext6.PerformClick()
+        Assert.True(moForm.pnl1.Visible)
+        Assert.Equal("Configure Hardware Inventory to Import WIR Settings", moForm.chkEditMof.Text)
+        Assert.False(moForm.txtMOF.Enabled)
+        Assert.True(moForm.chkReports.Enabled AndAlso moForm.chkReports.Checked)
+        Assert.True(moForm.chkNoRBAC.Enabled)
+        Assert.Contains("Site Database: CM_ABC on SQL01.contoso.com", Log)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsPage_NoReportingPoint_ReportsCannotBeChosen()
+        SeedSite(msRepository)
+        BehindTheLicenceCheck()
+        moForm.btnNext6.PerformClick()
+        Assert.False(moForm.chkReports.Enabled OrElse moForm.chkReports.Checked)
+        Assert.Contains("SRS Reporting Point does not exist on your system.", Log)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsPage_CM07_OffersTheSiteSmsDefMof_AndRefusesAnotherFile()
+        SetSite(msSite, "4.00.6487.2000", "6487", False)
+        Dim sInstall As String = Path.Combine(msDir, "SMS")
+        Directory.CreateDirectory(Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv"))
+        File.WriteAllText(Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv", "sms_def.mof"), "")
+        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
+            oKey.SetValue("Installation Directory", sInstall)
+        End Using
+        BehindTheLicenceCheck()
+        moForm.btnNext6.PerformClick()
+        Assert.True(moForm.Label2.Visible AndAlso moForm.txtMOF.Enabled)
+        Assert.Equal(sInstall & "\inboxes\clifiles.src\hinv\sms_def.mof", moForm.txtMOF.Text)
+
+        moForm.txtMOF.Text = Path.Combine(msDir, "other.mof")
+        moForm.chkEditMof.Checked = True
+        moForm.chkReports.Checked = False
+        Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext1.PerformClick)
+        Assert.Contains(oTexts, Function(s) s.Contains("The file chosen as the sms_def.mof is not a sms_def.mof."))
+        Assert.Null(G.gsSMSDefMof)
+    End Sub
+
+    <Fact>
+    Public Sub ReportingPointPage_ListsEachPointChecked_WithFolderAndPort_AndNeedsOneChecked()
+        SeedSite(msRepository, ReportServer(moServer.Port), "http://rp2.contoso.com/ReportServer")
+        BehindTheLicenceCheck()
+        ChooseOptions(True, True)
+        Assert.True(moForm.pnl2.Visible)
+        Assert.Equal({ReportServer(moServer.Port), "http://rp2.contoso.com/ReportServer"}, moForm.lstSRSConnect.Items.Cast(Of String)())
+        Assert.Equal(2, moForm.lstSRSConnect.CheckedItems.Count)
+        Assert.Equal("ConfigMgr_ABC/Warranty Information Reporting v3", moForm.txtSRSFolder.Text)
+        Assert.Equal("1433", moForm.txtPort.Text)
+
+        moForm.lstSRSConnect.SetItemChecked(0, False)
+        moForm.lstSRSConnect.SetItemChecked(1, False)
+        Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext2.PerformClick)
+        Assert.Contains(oTexts, Function(s) s.Contains("At least one reporting point must be selected to continue."))
+        Assert.True(moForm.pnl2.Visible)
+
+        ' RemoveFolder: the last part of the folder is the one the setup creates, in the rest.
+        moForm.lstSRSConnect.SetItemChecked(0, True)
+        moForm.txtSRSFolder.Text = "ConfigMgr_ABC/Custom/WIR v3"
+        moForm.txtPort.Text = "1500"
+        moForm.cmdNext2.PerformClick()
+        Assert.True(moForm.pnl3.Visible)
+        Assert.Equal({ReportServer(moServer.Port) & "/ReportService2010.asmx"}, G.gsSRSConnect)
+        Assert.Equal("ConfigMgr_ABC/Custom", G.gsSRSFolder)
+        Assert.Equal("WIR v3", G.gsParentFolder)
+        Assert.Equal("1500", G.gsPort)
+    End Sub
+
+    <Fact>
+    Public Sub ProxyPage_RefusesAURLWithoutHttp_ThenRunSetupHandsTheProxyToTheClient_SendsTelemetry_AndCompletes()
+        BehindTheLicenceCheck()
+        moForm.chkTrack.Checked = True
+        ChooseOptions(False, True)
+        Assert.True(moForm.pnl3.Visible)
+        moForm.txtProxyURL.Text = "proxy.contoso.com:8080"
+        Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext3.PerformClick)
+        Assert.Contains(oTexts, Function(s) s.Contains("Please ensure the Proxy URL has the http prefix."))
+        Assert.True(moForm.pnl3.Visible)
+
+        moForm.txtProxyURL.Text = "http://proxy.contoso.com:8080"
+        moForm.txtProxyUser.Text = "CONTOSO\proxyuser"
+        moForm.txtProxyPassword.Text = "Pa55word"
+        moForm.cmdNext3.PerformClick()
+        Assert.True(moForm.pnl5.Visible)
+        Assert.True(moForm.prgBar.Value > 0)
+        Assert.Equal("Your Log file is located at: " & G.gsLogFileName, moForm.lblLog.Text)
+        Dim oClient As XElement = XElement.Load(Path.Combine(G.gsMSIDir, "WarrantyInformationReporting.exe.config"))
+        Dim Setting = Function(sKey As String) oClient.Descendants("add").Single(Function(a) a.@key = sKey).@value
+        Assert.Equal("http://proxy.contoso.com:8080", Setting("ProxyURL"))
+        Assert.Equal("CONTOSO\proxyuser", Setting("ProxyUser"))
+        Assert.Equal("Pa55word", WarrantyInformationReporting.GeneralModule.Decrypt(Setting("ProxyPassword"), "PROXY_PASSWORD_KEY_PLACEHOLDER"))
+        Assert.Contains("AddSetupData sCompany=Acme Corp sVersion=3.5.0.0 sCMVersion=CM16", moServer.Requests)
+
+        ' Open Log File hands the log to Process.Start; Mono can only open it through the host's opener.
+        Dim oError As Exception = Record.Exception(AddressOf moForm.cmdOpen.PerformClick)
+        Assert.True(oError Is Nothing OrElse oError.StackTrace.Contains("Process.Start"), CStr(oError?.ToString()))
+    End Sub
+
+    <Fact>
+    Public Sub NoRBAC_TheSwitchInAnyCase_OrTheBox_ChooseCM12()
+        G.gsCommandLine = "/norbac"
+        BehindTheLicenceCheck()
+        Assert.Equal("CM12", G.gsSCCMVer)
+
+        G.gsCommandLine = "/OTHER"
+        WIRv3Setup.SiteModule.DetermineSCCMVersion()
+        Assert.Equal("CM16", G.gsSCCMVer)
+        ChooseOptions(False, False, True)
+        Assert.Equal("CM12", G.gsSCCMVer)
+        Assert.Contains("Non-RBAC reports have been chosen to be installed.", Log)
+    End Sub
+
+    <Fact>
+    Public Sub DetermineSCCMVersion_Branches()
+        G.goWQLConnection = WIRv3Setup.SiteModule.ConnectToWMI("", "", "")
+        For Each oCase In {({"4.00.6487.2000", "6487", "", "CM07"}), ({"5.00.7711.0000", "7711", "", "CM12"}), ({"5.00.7958.1000", "7958", "", "CM12R2"}),
+                           ({"5.00.8239.1000", "8239", "feature", "CM12R2"}), ({"5.00.8790.1000", "8790", "feature", "CM16"})}
+            SetSite(msSite, oCase(0), oCase(1), oCase(2) <> "")
+            WIRv3Setup.SiteModule.DetermineSCCMVersion()
+            Assert.Equal(oCase(3), G.gsSCCMVer)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ReadNewXMLFileFormat_ReadsTheShippedFile()
+        G.gsXMLFile = Path.Combine(SetupDir, "WIRv3.xml")
+        WIRv3Setup.SetupModule.ReadNewXMLFileFormat()
+        Dim oReport = G.gLListofReports.Single()
+        Assert.Equal("Warranty Information", oReport.sName)
+        Assert.True(oReport.bSRS)
+        Assert.False(oReport.bHidden)
+        Assert.Equal(2, oReport.iNumSQL)
+        Assert.Equal(0, oReport.iSQLEntryPoint)
+        Assert.Equal(2, G.giTotalSQL)
+        Assert.Equal({"CM12", "CM12R2"}, G.goSQL.Select(Function(q) q.sVersion))
+        Assert.Contains("fn_rbac_GS_ES_Warranty3(@UserSIDs)", G.goSQL(1).sSQL)
+        Assert.Equal("Text", G.goSQL(0).sType)
+        Assert.Contains("XML File Version: 3.5", Log)
+    End Sub
+
+End Class
