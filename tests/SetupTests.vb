@@ -21,6 +21,7 @@ Public Class SetupTests
     Public Sub New(ByVal oServer As StandInServerFixture)
         moServer = oServer
         msSite = SeedSite(msRepository, ReportServer(oServer.Port))
+        Directory.CreateDirectory(Catalogue("ConfigMgr_ABC"))
         Environment.SetEnvironmentVariable("WMI_REPOSITORY", msRepository)
         Dim sConfig As String = Path.Combine(msDir, "WIRv3Setup.exe.config")
         File.WriteAllText(sConfig, File.ReadAllText(Path.Combine(SetupDir, "WIRv3Setup.exe.config")).Replace(":8731/", ":" & oServer.Port & "/"))
@@ -31,12 +32,13 @@ Public Class SetupTests
         G.gbProxy = False
         G.gsSCCMVer = ""
         G.gsSMSDefMof = Nothing
+        G.gsPort = "1433"
         moForm = Global.My.MyProject.Forms.frmMain
         moForm.Show()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        moForm.Close()
+        If Not moForm.IsDisposed Then moForm.Close()
         Environment.SetEnvironmentVariable("WMI_REPOSITORY", Nothing)
     End Sub
 
@@ -81,14 +83,22 @@ Public Class SetupTests
     End Sub
 
     ''' <summary>The options page's boxes, then its Next.</summary>
-    Private Function ChooseOptions(ByVal bReports As Boolean, ByVal bProxy As Boolean, Optional ByVal bNoRBAC As Boolean = False) As List(Of String)
+    Private Function ChooseOptions(ByVal bReports As Boolean, ByVal bProxy As Boolean, Optional ByVal bNoRBAC As Boolean = False, Optional ByVal bInventory As Boolean = False, Optional ByVal bPackage As Boolean = False) As List(Of String)
         moForm.btnNext6.PerformClick()
-        moForm.chkEditMof.Checked = False
+        moForm.chkEditMof.Checked = bInventory
         moForm.chkReports.Checked = bReports
-        moForm.chkCreatePkg.Checked = False
+        moForm.chkCreatePkg.Checked = bPackage
         moForm.chkProxy.Checked = bProxy
-        moForm.chkNoRBAC.Checked = bNoRBAC
+        If moForm.chkNoRBAC.Enabled Then moForm.chkNoRBAC.Checked = bNoRBAC
         Return WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext1.PerformClick)
+    End Function
+
+    Private Function Instances(ByVal sClass As String) As List(Of XElement)
+        Return XElement.Load(Path.Combine(msSite, sClass & ".xml")).Elements("instance").ToList()
+    End Function
+
+    Private Function Catalogue(ByVal sItem As String) As String
+        Return Path.Combine(moServer.DataFolder, "ssrs", sItem)
     End Function
 
     Private ReadOnly Property Log As String
@@ -278,6 +288,89 @@ Public Class SetupTests
         Assert.Contains("fn_rbac_GS_ES_Warranty3(@UserSIDs)", G.goSQL(1).sSQL)
         Assert.Equal("Text", G.goSQL(0).sType)
         Assert.Contains("XML File Version: 3.5", Log)
+    End Sub
+
+    <Fact>
+    Public Sub RunSetup_CM12R2_EveryOption_CreatesClassReportsAndPackage_AndTheUninstallerRemovesThemAll()
+        SetSite(msSite, "5.00.8239.1000", "8239", True)
+        BehindTheLicenceCheck()
+        ChooseOptions(True, False, bInventory:=True, bPackage:=True)
+        moForm.cmdNext2.PerformClick()
+        Assert.True(moForm.pnl5.Visible)
+
+        Dim oClass As XElement = Instances("SMS_InventoryClass").Single()
+        Assert.Equal("Ralrato|Warranty3|1.0", oClass.@SMSClassID)
+        Assert.Equal("ES_Warranty3", oClass.@ClassName)
+        Dim oProperties = oClass.Element("Properties").Elements("object").ToList()
+        Assert.Equal(44, oProperties.Count)
+        Assert.Equal("True", oProperties.Single(Function(p) p.@PropertyName = "ES_Warranty3_Key").@IsKey)
+        Assert.Equal("101", oProperties.Single(Function(p) p.@PropertyName = "HWEndDateTime").@Type)
+
+        Dim sFolder As String = Catalogue("ConfigMgr_ABC/Warranty Information Reporting v3")
+        Assert.Contains("Data Source=SQL01.contoso.com,1433;Initial Catalog=CM_ABC", File.ReadAllText(Path.Combine(sFolder, "WIR")))
+        Dim sReport As String = File.ReadAllText(Path.Combine(sFolder, "Warranty Information"))
+        Assert.Contains("fn_rbac_GS_ES_Warranty3(@UserSIDs)", sReport)
+        Assert.Contains("<DataSourceReference>/ConfigMgr_ABC/Warranty Information Reporting v3/WIR</DataSourceReference>", sReport)
+
+        Dim oPackage As XElement = Instances("SMS_Package").Single()
+        Assert.Equal("Warranty Information Reporting", oPackage.@Name)
+        Assert.Equal(G.gsMSIDir, oPackage.@PkgSourcePath)
+        Dim oProgram As XElement = Instances("SMS_Program").Single()
+        Assert.Equal(oPackage.@PackageID, oProgram.@PackageID)
+        Assert.Equal("WarrantyInformationReporting.exe /AUTO", oProgram.@CommandLine)
+
+        Dim oTexts As List(Of String) = Nothing
+        RunUninstallWindow(msRepository, True, True, True, oTexts)
+        Assert.Contains(oTexts, Function(s) s.Contains("Uninstall Completed."))
+        Assert.False(Directory.Exists(sFolder))
+        Assert.Empty(Instances("SMS_InventoryClass"))
+        Assert.Empty(Instances("SMS_Package"))
+        Assert.Empty(Instances("SMS_Program"))
+    End Sub
+
+    <Fact>
+    Public Sub RunSetup_CM07_EveryOption_AddsTheClassToSmsDefMofOnce_SaysTheReportingPointIsDown_AndStillMakesThePackage()
+        SetSite(msSite, "4.00.6487.2000", "6487", False)
+        WriteClass(msSite, "SMS_SCI_SiteDefinition", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("SQLServerName", "127.0.0.1"), New XAttribute("SQLDatabaseName", "SMS_ABC")))
+        Dim sInstall As String = Path.Combine(msDir, "SMS")
+        Dim sMof As String = Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv", "sms_def.mof")
+        Directory.CreateDirectory(Path.GetDirectoryName(sMof))
+        File.WriteAllText(sMof, "// sms_def.mof" & vbCrLf)
+        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
+            oKey.SetValue("Installation Directory", sInstall)
+        End Using
+        BehindTheLicenceCheck()
+        ChooseOptions(True, False, bInventory:=True, bPackage:=True)
+        Assert.Equal({"https://127.0.0.1/reportserver"}, moForm.lstSRSConnect.Items.Cast(Of String)())
+        Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext2.PerformClick)
+        Assert.Contains(oTexts, Function(s) s.Contains("Unable to connect to SSRS. REPORTS WILL NOT BE CREATED. Please see log file."))
+        Assert.Contains("Error when connecting to SRS URL: http://127.0.0.1/reportserver/ReportService2010.asmx", Log)
+        Assert.True(moForm.pnl5.Visible)
+        Assert.Single(Instances("SMS_Package"))
+        Assert.Empty(Instances("SMS_InventoryClass"))
+
+        WithMessageBoxes(DialogResult.OK, AddressOf WIRv3Setup.SetupModule.RunSetup)
+        Dim sText As String = File.ReadAllText(sMof)
+        Assert.Equal(1, sText.Split({"SMS_Class_ID(""Ralrato|Warranty3|1.0"")"}, StringSplitOptions.None).Length - 1)
+        Assert.Contains("[SMS_Report(TRUE), key] string ES_Warranty3_Key;", sText)
+        Assert.Contains("ES_Warranty3 is already in: ", Log)
+    End Sub
+
+    <Fact>
+    Public Sub RunSetup_Reports_OnEachPoint_NonRBACWhenChosen_HiddenInTheirFolder_AndWarnsOfTheRemotePoint()
+        SeedSite(msRepository, ReportServer(moServer.Port), "http://127.0.0.1:" & moServer.Port & "/reportserver")
+        BehindTheLicenceCheck()
+        Dim sXml As String = Path.Combine(msDir, "WIRv3.xml")
+        File.WriteAllText(sXml, File.ReadAllText(G.gsXMLFile).Replace("<Folder></Folder>", "<Folder>Details</Folder>").Replace("<Hidden>False</Hidden>", "<Hidden>True</Hidden>"))
+        G.gsXMLFile = sXml
+        ChooseOptions(True, False, bNoRBAC:=True)
+        Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext2.PerformClick)
+        Assert.Contains(oTexts, Function(s) s.Contains("A remote reporting point has been detected."))
+        Dim sReport As String = File.ReadAllText(Catalogue("ConfigMgr_ABC/Warranty Information Reporting v3/Details/Warranty Information"))
+        Assert.Contains("FROM v_R_System SYS INNER JOIN v_GS_ES_Warranty3 WAR", sReport)
+        Assert.DoesNotContain("fn_rbac", sReport)
+        Assert.Equal(2, moServer.Requests.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Contains("CreateCatalogItem ItemType=Report Name=Warranty Information Parent=/ConfigMgr_ABC/Warranty Information Reporting v3/Details Overwrite=true Name=Hidden Value=True")))
+        Assert.Contains("CreateFolder /ConfigMgr_ABC/Warranty Information Reporting v3: The item 'Warranty Information Reporting v3' already exists.", Log)
     End Sub
 
 End Class

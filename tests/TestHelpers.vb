@@ -147,9 +147,35 @@ Module TestHelpers
         WriteClass(sSms, "SMS_ProviderLocation", New XElement("instance", New XAttribute("Machine", Environment.MachineName), New XAttribute("SiteCode", "ABC"), New XAttribute("ProviderForLocalSite", "True")))
         SetSite(sSite, "5.00.8790.1000", "8790", True)
         WriteClass(sSite, "SMS_SCI_SiteDefinition", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("SQLServerName", "SQL01.contoso.com"), New XAttribute("SQLDatabaseName", "CM_ABC")))
+        WriteClass(sSite, "SMS_InventoryClass", KeyProperty("SMSClassID"))
+        WriteClass(sSite, "SMS_InventoryClassProperty")
+        WriteClass(sSite, "SMS_Package", KeyProperty("PackageID"))
+        WriteClass(sSite, "SMS_Program", KeyProperty("PackageID"), KeyProperty("ProgramName"))
         WriteClass(sSite, "SMS_SCI_SysResUse", sReportServerURIs.Select(Function(sURI) New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
             New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("SERVER REMOTE NAME", "Value1", "RPSERVER"), Prop("REPORTSERVERURI", "Value2", sURI)))).ToArray())
         Return sSite
+    End Function
+
+    Private Function KeyProperty(ByVal sName As String) As XElement
+        Return New XElement("property", New XAttribute("name", sName), New XAttribute("key", "True"))
+    End Function
+
+    ''' <summary>
+    ''' Runs the uninstaller's Main here on a repository, ticks its boxes, clicks Uninstall and answers
+    ''' its message boxes; returns its window.
+    ''' </summary>
+    Public Function RunUninstallWindow(ByVal sRepository As String, ByVal bInventory As Boolean, ByVal bReports As Boolean, ByVal bPackage As Boolean, ByRef oTexts As List(Of String)) As WIR_Uninstall.frmMain
+        Dim oWindow As WIR_Uninstall.frmMain = Nothing
+        Environment.SetEnvironmentVariable("WMI_REPOSITORY", sRepository)
+        oTexts = WithMessageBoxes(DialogResult.OK, AddressOf WIR_Uninstall.Uninstall.Main,
+            Sub()
+                oWindow = WIR_Uninstall.My.MyProject.Forms.frmMain
+                oWindow.chkInventory.Checked = bInventory
+                oWindow.chkReports.Checked = bReports
+                oWindow.chkPkg.Checked = bPackage
+                oWindow.BeginInvoke(New Action(AddressOf oWindow.btnUninstall.PerformClick))
+            End Sub)
+        Return oWindow
     End Function
 
     Public Function Prop(ByVal sName As String, ByVal sValueName As String, ByVal sValue As String) As XElement

@@ -37,17 +37,9 @@ Public Class UninstallTests
         Return XElement.Load(Path.Combine(msSite, sClass & ".xml")).Elements("instance").Count()
     End Function
 
-    ''' <summary>Runs the uninstaller's Main here, clicking Uninstall and answering its message boxes.</summary>
     Private Function RunWindow(ByVal bInventory As Boolean, ByVal bReports As Boolean, ByVal bPackage As Boolean) As List(Of String)
-        Environment.SetEnvironmentVariable("WMI_REPOSITORY", msRepository)
-        Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf WIR_Uninstall.Uninstall.Main,
-            Sub()
-                moWindow = WIR_Uninstall.My.MyProject.Forms.frmMain
-                moWindow.chkInventory.Checked = bInventory
-                moWindow.chkReports.Checked = bReports
-                moWindow.chkPkg.Checked = bPackage
-                moWindow.BeginInvoke(New Action(AddressOf moWindow.btnUninstall.PerformClick))
-            End Sub)
+        Dim oTexts As List(Of String) = Nothing
+        moWindow = RunUninstallWindow(msRepository, bInventory, bReports, bPackage, oTexts)
         Environment.SetEnvironmentVariable("WMI_REPOSITORY", Nothing)
         Return oTexts
     End Function
@@ -66,7 +58,8 @@ Public Class UninstallTests
 
     <Fact>
     Public Sub Window_ReportingPointDown_SaysSo_AndStillRemovesTheRest()
-        SeedSite(msRepository, "http://127.0.0.1:" & FreePort() & "/ReportServer")
+        WriteClass(msSite, "SMS_SCI_SysResUse", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
+            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("REPORTSERVERURI", "Value2", "http://127.0.0.1:" & FreePort() & "/ReportServer"))))
         Dim oTexts = RunWindow(True, True, False)
         Assert.Contains(oTexts, Function(s) s.Contains("Unable to connect to SSRS"))
         Assert.True(ReportsExist)

@@ -243,7 +243,7 @@ Public Class frmMain
         gbProxy = chkProxy.Checked
         AddLine("Proxy: " + chkProxy.Checked.ToString, 1)
 
-        If chkNoRBAC.Checked = True Then
+        If chkNoRBAC.Checked = True And chkNoRBAC.Enabled = True Then
             gsSCCMVer = "CM12"
             AddLine("Non-RBAC reports have been chosen to be installed.", 1)
         End If

@@ -2,7 +2,8 @@
 ' services WIRE and WIRO (GetWarrantyData), the licence service ES_Info (ValidLK, which refuses
 ' every key) and the telemetry service ralratodownloads (AddSetupData, recorded), and in place of
 ' SQL Server Reporting Services its ReportService2010 endpoint
-' (/ReportServer/ReportService2010.asmx), whose catalogue is the folder ssrs in the data folder.
+' (/ReportServer/ReportService2010.asmx: GetSystemPermissions, CreateFolder, CreateDataSource,
+' CreateCatalogItem, DeleteItem), whose catalogue is the folder ssrs in the data folder.
 ' Not the real services.
 '
 '   mono StandInServer.exe <port> <data folder>
@@ -110,13 +111,19 @@ Module Server
     ''' </summary>
     Private Function Recorded(ByVal sPath As String, ByVal oCall As XElement, ByVal sResult As String) As XElement
         Dim sMethod As String = oCall.Name.LocalName
-        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), sPath & " " & sMethod & " " & String.Join(" ", oCall.Descendants().Where(Function(e) Not e.HasElements).Select(Function(e) e.Name.LocalName & "=" & e.Value)) & vbLf)
+        Record(sPath, oCall)
         Return New XElement(TempUri + (sMethod & "Response"), New XElement(TempUri + (sMethod & "Result"), sResult))
     End Function
 
+    ''' <summary>Appends a call, with the values it sends (not a definition's content), to requests.log.</summary>
+    Private Sub Record(ByVal sPath As String, ByVal oCall As XElement)
+        Dim oValues = oCall.Descendants().Where(Function(e) Not e.HasElements AndAlso e.Name.LocalName <> "Definition")
+        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), sPath & " " & oCall.Name.LocalName & " " & String.Join(" ", oValues.Select(Function(e) e.Name.LocalName & "=" & e.Value)) & vbLf)
+    End Sub
+
     ''' <summary>
     ''' SSRS's ReportService2010: the catalogue is the folder ssrs in the data folder, a catalogue
-    ''' folder a folder and an item a file.
+    ''' folder a folder and an item a file (a data source its definition, a report its RDL).
     ''' </summary>
     Private Function ReportServer(ByVal oCall As XElement) As XElement
         Dim ns As XNamespace = oCall.Name.Namespace
@@ -135,10 +142,21 @@ Module Server
                 Else
                     Throw New Exception("The item '" & oCall.Element(ns + "ItemPath").Value & "' cannot be found.")
                 End If
+            Case "CreateFolder", "CreateDataSource", "CreateCatalogItem"
+                Dim sName As String = oCall.Elements().First(Function(e) e.Name.LocalName <> "ItemType").Value
+                Dim sParent As String = Path.Combine(sCatalogue, oCall.Element(ns + "Parent").Value.TrimStart("/"c))
+                Dim sItem As String = Path.Combine(sParent, sName)
+                If Not Directory.Exists(sParent) Then Throw New Exception("The item '" & oCall.Element(ns + "Parent").Value & "' cannot be found.")
+                If Directory.Exists(sItem) OrElse (File.Exists(sItem) AndAlso oCall.Element(ns + "Overwrite")?.Value <> "true") Then Throw New Exception("The item '" & sName & "' already exists.")
+                Select Case oCall.Name.LocalName
+                    Case "CreateFolder" : Directory.CreateDirectory(sItem)
+                    Case "CreateDataSource" : File.WriteAllText(sItem, oCall.Element(ns + "Definition").ToString())
+                    Case Else : File.WriteAllBytes(sItem, Convert.FromBase64String(oCall.Element(ns + "Definition").Value))
+                End Select
             Case Else
                 Throw New Exception("Unknown method: " & oCall.Name.LocalName)
         End Select
-        File.AppendAllText(Path.Combine(msDataFolder, "requests.log"), "/ReportServer " & oCall.Name.LocalName & " " & oCall.Value & vbLf)
+        Record("/ReportServer", oCall)
         Return oResponse
     End Function
 

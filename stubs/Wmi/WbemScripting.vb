@@ -143,6 +143,10 @@ Namespace WbemScripting
             Dim oStored As XElement = LoadClass(Folder, ClassName)
             Dim oOld As XElement = oStored.Elements("instance").FirstOrDefault(Function(i) CStr(i.Attribute("__id")) = CStr(E.Attribute("__id")))
             Dim oKeys As List(Of String) = KeyNames(oStored)
+            ' As the SMS provider gives a new package its PackageID: a declared key left empty gets a new value.
+            For Each sKey As String In oKeys.Where(Function(k) oOld Is Nothing AndAlso String.IsNullOrEmpty(CStr(GetValue(k))))
+                SetValue(sKey, Guid.NewGuid().ToString("N").Substring(0, 8).ToUpperInvariant())
+            Next
             If oOld Is Nothing AndAlso oKeys.Count > 0 Then
                 oOld = Matching(oStored, oKeys.Select(Function(k) New KeyValuePair(Of String, String)(k, CStr(GetValue(k)))).ToList()).FirstOrDefault()
             End If
@@ -160,6 +164,16 @@ Namespace WbemScripting
             Dim oStored As XElement = LoadClass(Folder, ClassName)
             oStored.Elements("instance").Where(Function(i) CStr(i.Attribute("__id")) = CStr(E.Attribute("__id"))).Remove()
             SaveClass(Folder, oStored)
+            ' As the SMS provider deletes a package's programs with it: instances of the namespace's
+            ' other classes that hold all of this one's key values go too.
+            Dim oKeys = KeyNames(oStored).Select(Function(k) New KeyValuePair(Of String, String)(k, CStr(GetValue(k)))).ToList()
+            If oKeys.Count = 0 Then Return
+            For Each oOther As XElement In Directory.GetFiles(Folder, "*.xml").Select(Function(f) LoadClass(Folder, Path.GetFileNameWithoutExtension(f))).Where(Function(c) c.@name <> oStored.@name)
+                Dim oGone As List(Of XElement) = Matching(oOther, oKeys)
+                If oGone.Count = 0 Then Continue For
+                oGone.Remove()
+                SaveClass(Folder, oOther)
+            Next
         End Sub
 
         Public Function SpawnInstance_() As SWbemObject
