@@ -93,6 +93,18 @@ Public Class SetupTests
         Return WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext1.PerformClick)
     End Function
 
+    ''' <summary>A CM07 site: its version, and its installation folder in the registry, holding an sms_def.mof.</summary>
+    Private Function SeedCM07() As String
+        SetSite(msSite, "4.00.6487.2000", "6487", False)
+        Dim sInstall As String = Path.Combine(msDir, "SMS")
+        Directory.CreateDirectory(Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv"))
+        File.WriteAllText(Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv", "sms_def.mof"), "// sms_def.mof" & vbCrLf)
+        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
+            oKey.SetValue("Installation Directory", sInstall)
+        End Using
+        Return sInstall
+    End Function
+
     Private Function Instances(ByVal sClass As String) As List(Of XElement)
         Return XElement.Load(Path.Combine(msSite, sClass & ".xml")).Elements("instance").ToList()
     End Function
@@ -169,13 +181,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub OptionsPage_CM07_OffersTheSiteSmsDefMof_AndRefusesAnotherFile()
-        SetSite(msSite, "4.00.6487.2000", "6487", False)
-        Dim sInstall As String = Path.Combine(msDir, "SMS")
-        Directory.CreateDirectory(Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv"))
-        File.WriteAllText(Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv", "sms_def.mof"), "")
-        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
-            oKey.SetValue("Installation Directory", sInstall)
-        End Using
+        Dim sInstall As String = SeedCM07()
         BehindTheLicenceCheck()
         moForm.btnNext6.PerformClick()
         Assert.True(moForm.Label2.Visible AndAlso moForm.txtMOF.Enabled)
@@ -330,15 +336,8 @@ Public Class SetupTests
 
     <Fact>
     Public Sub RunSetup_CM07_EveryOption_AddsTheClassToSmsDefMofOnce_SaysTheReportingPointIsDown_AndStillMakesThePackage()
-        SetSite(msSite, "4.00.6487.2000", "6487", False)
         WriteClass(msSite, "SMS_SCI_SiteDefinition", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("SQLServerName", "127.0.0.1"), New XAttribute("SQLDatabaseName", "SMS_ABC")))
-        Dim sInstall As String = Path.Combine(msDir, "SMS")
-        Dim sMof As String = Path.Combine(sInstall, "inboxes", "clifiles.src", "hinv", "sms_def.mof")
-        Directory.CreateDirectory(Path.GetDirectoryName(sMof))
-        File.WriteAllText(sMof, "// sms_def.mof" & vbCrLf)
-        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\SMS\Setup")
-            oKey.SetValue("Installation Directory", sInstall)
-        End Using
+        Dim sMof As String = Path.Combine(SeedCM07(), "inboxes", "clifiles.src", "hinv", "sms_def.mof")
         BehindTheLicenceCheck()
         ChooseOptions(True, False, bInventory:=True, bPackage:=True)
         Assert.Equal({"https://127.0.0.1/reportserver"}, moForm.lstSRSConnect.Items.Cast(Of String)())

@@ -162,17 +162,12 @@ Module SetupModule
     ''' source WIR for the site database, and each SRS report of WIRv3.xml.
     ''' </summary>
     Private Sub CreateReports()
-        Dim sParent As String = "/" & gsSRSFolder
-        Dim sFolder As String = sParent.TrimEnd("/"c) & "/" & gsParentFolder
+        Dim sRoot As String = ("/" & gsSRSFolder).TrimEnd("/"c)
+        Dim sFolder As String = sRoot & "/" & gsParentFolder
         For Each sConnect As String In gsSRSConnect
             SetSRSCredentials(sConnect)
             If gbConnectedToRP Then
-                Try
-                    moRS2010.CreateFolder(gsParentFolder, sParent, Nothing)
-                    AddLine("Folder created: " & sFolder, 1)
-                Catch ex As Exception
-                    AddLine("CreateFolder " & sFolder & ": " & ex.Message, 2)
-                End Try
+                CreateSRSFolder(gsParentFolder, sRoot)
                 Try
                     Dim oDefinition As New ReportService2010.DataSourceDefinition With {.Extension = "SQL", .ConnectString = "Data Source=" & gsServer & "," & gsPort & ";Initial Catalog=" & gsDB,
                         .CredentialRetrieval = ReportService2010.CredentialRetrievalEnum.Integrated, .Enabled = True}
@@ -186,6 +181,16 @@ Module SetupModule
                 Next
             End If
         Next
+    End Sub
+
+    ''' <summary>A catalogue folder ("" is the root); one that is there already is logged and kept.</summary>
+    Private Sub CreateSRSFolder(ByVal sName As String, ByVal sParent As String)
+        Try
+            moRS2010.CreateFolder(sName, If(sParent = "", "/", sParent), Nothing)
+            AddLine("Folder created: " & sParent & "/" & sName, 1)
+        Catch ex As Exception
+            AddLine("CreateFolder " & sParent & "/" & sName & ": " & ex.Message, 2)
+        End Try
     End Sub
 
     ''' <summary>
@@ -219,11 +224,7 @@ Module SetupModule
             Dim sParent As String = sFolder
             If oReport.sFolder <> "" Then
                 sParent = sFolder & "/" & oReport.sFolder
-                Try
-                    moRS2010.CreateFolder(oReport.sFolder, sFolder, Nothing)
-                Catch ex As Exception
-                    AddLine("CreateFolder " & sParent & ": " & ex.Message, 2)
-                End Try
+                CreateSRSFolder(oReport.sFolder, sFolder)
             End If
             Dim oRdl As New XmlDocument
             oRdl.Load(gsDIR & "\" & oReport.sName & ".rdl")

@@ -95,18 +95,9 @@ Module SiteModule
         End Try
     End Sub
 
-    ''' <summary>True when the site has a reporting services point.</summary>
+    ''' <summary>True when GetBaseFolder found a reporting services point of the site.</summary>
     Function CheckForSRS() As Boolean
-        Try
-            Dim sSQuery As String = "Select RoleName from SMS_SCI_SysResUse where sitecode='" & WQLSiteCode() & "' and rolename='SMS SRS Reporting Point'"
-            For Each objItem In goWQLConnection.ExecQuery(sSQuery, , wbemFlagReturnImmediately)
-                AddLine("SRS Reporting Point found.", 1)
-                Return True
-            Next
-        Catch ex As Exception
-            AddLine("Error in CheckForSRS: " & ex.Message, 3)
-        End Try
-        Return False
+        Return gsReportServerURI IsNot Nothing
     End Function
 
     ''' <summary>
