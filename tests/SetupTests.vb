@@ -180,19 +180,30 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub OptionsPage_CM07_OffersTheSiteSmsDefMof_AndRefusesAnotherFile()
+    Public Sub OptionsPage_CM07_OffersTheSiteSmsDefMof_StaysOnAnotherFile_ThenRunsWithTheSmsDefMof()
         Dim sInstall As String = SeedCM07()
         BehindTheLicenceCheck()
         moForm.btnNext6.PerformClick()
         Assert.True(moForm.Label2.Visible AndAlso moForm.txtMOF.Enabled)
-        Assert.Equal(sInstall & "\inboxes\clifiles.src\hinv\sms_def.mof", moForm.txtMOF.Text)
+        Dim sMof As String = sInstall & "\inboxes\clifiles.src\hinv\sms_def.mof"
+        Assert.Equal(sMof, moForm.txtMOF.Text)
 
         moForm.txtMOF.Text = Path.Combine(msDir, "other.mof")
         moForm.chkEditMof.Checked = True
         moForm.chkReports.Checked = False
+        moForm.chkCreatePkg.Checked = True
         Dim oTexts = WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext1.PerformClick)
         Assert.Contains(oTexts, Function(s) s.Contains("The file chosen as the sms_def.mof is not a sms_def.mof."))
         Assert.Null(G.gsSMSDefMof)
+        Assert.True(moForm.pnl1.Visible)
+        Assert.DoesNotContain("Running Setup.", Log)
+        Assert.Empty(Instances("SMS_Package"))
+
+        moForm.txtMOF.Text = sMof
+        WithMessageBoxes(DialogResult.OK, AddressOf moForm.cmdNext1.PerformClick)
+        Assert.Equal(1, File.ReadAllText(sMof).Split({"SMS_Class_ID(""Ralrato|Warranty3|1.0"")"}, StringSplitOptions.None).Length - 1)
+        Assert.Single(Instances("SMS_Package"))
+        Assert.Contains("Setup Completed.", Log)
     End Sub
 
     <Fact>

@@ -228,6 +228,7 @@ Public Class frmMain
             Else
                 If mbMOFExists Then
                     MsgBox("The file chosen as the sms_def.mof is not a sms_def.mof. Please choose another file.", MsgBoxStyle.OkOnly, "Warranty Information Reporting Setup")
+                    Exit Sub
                 End If
             End If
         End If
