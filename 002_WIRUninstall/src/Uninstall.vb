@@ -287,7 +287,7 @@ Module Uninstall
         TheTempFileName = My.Computer.FileSystem.GetTempFileName
         Dim discard As Integer
         Dim CharPos As Integer = TheTempFileName.Length
-        ' Walks back to the last backslash. For "C:\Temp\tmp1A.tmp", which has 17 characters, it
+        ' Walks back to the last separator. For "C:\Temp\tmp1A.tmp", which has 17 characters, it
         ' stops at index 7 with discard 10, and Remove leaves "C:\Temp".
         While Not (stringBuidler = Path.DirectorySeparatorChar Or CharPos = 1)
             CharPos -= 1
