@@ -50,7 +50,15 @@ Public Class ClientLookupTests
 
     <Fact>
     Public Sub Connect_ShowsTheAnswer_WithTheSoftwareBlockOnlyForHP()
-        Dim f As frmMain = Connect("localhost")
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB") ' day first
+        Dim f As frmMain
+        Try
+            f = Connect("localhost")
+            Assert.Equal("en-GB", Threading.Thread.CurrentThread.CurrentCulture.Name)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+        End Try
         Assert.Equal("HP Model 800 SFF", f.tb_Model.Text)
         Assert.Equal(HPSerial, f.tb_SerialNumber.Text)
         Assert.Equal("EliteDesk", f.tb_Line.Text)
@@ -63,8 +71,9 @@ Public Class ClientLookupTests
         Assert.Contains("BBSN: BB-" & HPSerial, sLog)
         Assert.Contains("BiosDate: 2020-1-15", sLog)
 
-        Connect("DELLPC")
+        Connect("DELLPC") ' its record has an empty hardware start date
         Assert.Equal("Dell Inc.", f.tb_Manufacture.Text)
+        Assert.Equal("", f.tb_HW_StartDate.Text)
         Assert.Equal("2026-03-01", f.tb_HW_EndDate.Text)
         Assert.False(f.lblSoftware.Visible)
     End Sub

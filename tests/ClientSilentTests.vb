@@ -36,10 +36,10 @@ Public Class ClientSilentTests
     <Fact>
     Public Sub Auto_CommandLineValuesReachTheRequest_OnWiroHttp()
         Dim sDir As String = ClientCopy(moServer.Port)
-        RunClient(sDir, "/AUTO /MODEL\""M1\"" /2MODEL\""M2\"" /MSSYSMODEL\""SKU9\"" /MAN\""Maker\"" /BBSN\""B1\"" /BIOSSN\""S1\"" /ESN\""E1\"" /BIOSDATE\""2019-05-05\"" /WEBSERVICE\""WIRO\"" /WEBTRANSPORT\""http\"" /CO\""Acme West\"" /KEY\""K-1\""", msRepository)
+        RunClient(sDir, "/AUTO /MODEL\""M1/G2\"" /2MODEL\""M2\"" /MSSYSMODEL\""SKU9\"" /MAN\""Maker\"" /BBSN\""B1\"" /BIOSSN\""S1\"" /ESN\""E1\"" /BIOSDATE\""2019-05-05\"" /WEBSERVICE\""WIRO\"" /WEBTRANSPORT\""http\"" /CO\""Acme West\"" /KEY\""K-1\""", msRepository)
         Dim sRequest As String = LastRequest()
         Assert.StartsWith("/WIRO/http/", sRequest)
-        For Each sField As String In {"Company=Acme West ", "LKey=K-1 ", "sModel=M1 ", "sSecondModel=M2 ", "sMSSysModel=SKU9", "sManufacturer=Maker ", "sBBSN=B1 ", "sBIOSSN=S1 ", "sESN=E1 ", "sBIOSDate=2019-05-05 "}
+        For Each sField As String In {"Company=Acme West ", "LKey=K-1 ", "sModel=M1/G2 ", "sSecondModel=M2 ", "sMSSysModel=SKU9", "sManufacturer=Maker ", "sBBSN=B1 ", "sBIOSSN=S1 ", "sESN=E1 ", "sBIOSDate=2019-05-05 "}
             Assert.Contains(sField, sRequest)
         Next
     End Sub

@@ -228,7 +228,7 @@ Public Class StandInServerFixture
                          New XAttribute("sDescription", "HP desktop"), New XAttribute("sLine", "EliteDesk"), New XAttribute("sHWStartDate", "2020-02-01"), New XAttribute("sHWEndDate", "2027-02-01"),
                          New XAttribute("sHWService", "Onsite"), New XAttribute("sHWStatus", "Active"), New XAttribute("sSWStartDate", "2020-02-01"), New XAttribute("sSWEndDate", "2023-02-01"), New XAttribute("sSWService", "Phone")),
             New XElement("record", New XAttribute("sSerialNumber", DellSerial), New XAttribute("sManufacturer", "Dell Inc."), New XAttribute("sDescription", "Dell desktop"),
-                         New XAttribute("sHWStartDate", "2021-03-01"), New XAttribute("sHWEndDate", "2026-03-01"), New XAttribute("sSWStartDate", "n/a"), New XAttribute("sSWEndDate", "n/a")))
+                         New XAttribute("sHWStartDate", ""), New XAttribute("sHWEndDate", "2026-03-01"), New XAttribute("sSWStartDate", "n/a"), New XAttribute("sSWEndDate", "n/a")))
         oRecords.Save(Path.Combine(DataFolder, "warranty.xml"))
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(BinDir, "StandInServer.exe") & """ " & Port & " """ & DataFolder & """")
         psi.UseShellExecute = False

@@ -124,6 +124,7 @@ Module GeneralModule
         Loop
 
         FilePath = Tmppath.Remove(PathLength, CharCount)
+        My.Computer.FileSystem.DeleteFile(Tmppath)
 
         gsLogFileName = FilePath & "\WIRv3_Setup.log"
 

@@ -295,6 +295,7 @@ Module Uninstall
             discard += 1
         End While
         gsLogFileName = TheTempFileName.Remove(CharPos, discard) & "\WIR_Uninstall.log"
+        My.Computer.FileSystem.DeleteFile(TheTempFileName)
     End Sub
 
     Public Sub GetLogFilePath()

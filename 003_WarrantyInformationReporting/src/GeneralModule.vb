@@ -67,7 +67,7 @@ Module GeneralModule
             sSlash = Command() 'sSlash will store the command line.
             For i = 0 To sSlash.Length - 1 '0 is added since i starts from zero nevertheless the length of the string starts counting from 1 - We need to subtract 1 from the length of the string so that our code makes sense
                 sLetter = sSlash.Substring(i, 1) 'Get one letter at a time from the string.
-                If sLetter = cForwardSlash Then 'Do we have a forward slash?
+                If sLetter = cForwardSlash And bGetInfo = False Then 'Do we have a forward slash outside the value?
                     bReadSwitch = True 'Yes, set the variable to TRUE.
                     sString = "" 'Make sure you empty the variable.
                 ElseIf sLetter = cDoubleQuotes And bReadSwitch = True Then
@@ -225,7 +225,7 @@ ByVal vstrDecryptionKey As String) As String
         strStringWithOutNulls = vstrStringWithNulls
         ' Test for the null character and get its position.
         Do While intPosition > 0
-            intPosition = InStr(intPosition, vstrStringWithNulls,  _
+            intPosition = InStr(intPosition, strStringWithOutNulls,  _
             vbNullChar)
 
             ' If a null is found, remove it from the string.
@@ -322,6 +322,7 @@ ByVal vstrDecryptionKey As String) As String
                 j += 1
             Loop
             gsLogFileName = sString.Remove(i, j) & "\WIRv3.log"
+            My.Computer.FileSystem.DeleteFile(sString)
         Catch ex As Exception
             gsLogFileName = "C:\WIRv3.log"
         End Try

@@ -417,9 +417,8 @@ Module WorkingCode
         End
     End Sub
     ''' <summary>
-    ''' Expects DMTF text such as yyyymmddHHMMSS.ffffff+UUU. It keeps only the date, formats it with
-    ''' the current culture and passes that text to SortDate, so the path taken depends on culture.
-    ''' A culture using "." separators, such as dd.MM.yyyy, takes the dotted branch; en-US takes the
+    ''' Expects DMTF text such as yyyymmddHHMMSS.ffffff+UUU. It keeps only the date, formats it
+    ''' en-US, the culture SortDate reads it in, and passes that text to SortDate, which takes the
     ''' IsDate branch. Text that fails to parse returns Nothing.
     ''' </summary>
     Public Function ConvertFromWMIDate(ByVal sDate As String) As String
@@ -427,7 +426,7 @@ Module WorkingCode
         Try
             Dim tempDate As DateTime = ManagementDateTimeConverter.ToDateTime(sDate)
             tempDate = tempDate.Date
-            ln = SortDate(tempDate.ToString)
+            ln = SortDate(tempDate.ToString(New Globalization.CultureInfo("en-US", False)))
         Catch ex As Exception
             AddLine("Error in ConvertFromWMIDate: " & ex.Message, 1)
         End Try
@@ -444,6 +443,7 @@ Module WorkingCode
         Dim sToFind As String
         Dim sDay As String, sMonth As String, sYear As String
         Dim ln As String = ""
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
         Try
             If sDate = "" Then
@@ -519,6 +519,7 @@ Module WorkingCode
         Catch ex As Exception
             AddLine("Error Handle Triggared in frmMain.SortDate", 3)
         End Try
+        Threading.Thread.CurrentThread.CurrentCulture = oCulture
 
         Return ln
 

@@ -136,11 +136,9 @@ Public Class frmMain
             txtDSC.Text = CStr(giReliability) 'Show work done to find data source.
 
             tb_HW_Service.Text = goWIRData.sHWService
-            ' CDate throws on an empty or unparseable string, so one bad date ends the Try here.
-            ' Nothing below it runs: the software block, the extra fields and btnUpdate are all
-            ' skipped.
-            tb_HW_StartDate.Text = CDate(goWIRData.sHWStartDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
-            tb_HW_EndDate.Text = CDate(goWIRData.sHWEndDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+            ' A date that does not parse (empty, "n/a") is shown as it came.
+            tb_HW_StartDate.Text = If(IsDate(goWIRData.sHWStartDate), CDate(goWIRData.sHWStartDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), goWIRData.sHWStartDate)
+            tb_HW_EndDate.Text = If(IsDate(goWIRData.sHWEndDate), CDate(goWIRData.sHWEndDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), goWIRData.sHWEndDate)
             tb_HW_ServiceLevel.Text = goWIRData.sHWServiceLevel
             tb_HW_Deliverables.Text = goWIRData.sHWDeliverables
             tb_HW_Status.Text = goWIRData.sHWStatus
@@ -150,8 +148,8 @@ Public Class frmMain
             If goWIRData.sManufacturer.Contains("HP") Or _
                goWIRData.sManufacturer.Contains("Hewlett") Then
                 tb_SW_Service.Text = goWIRData.sSWService
-                tb_SW_StartDate.Text = CDate(goWIRData.sSWStartDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
-                tb_SW_EndDate.Text = CDate(goWIRData.sSWEndDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+                tb_SW_StartDate.Text = If(IsDate(goWIRData.sSWStartDate), CDate(goWIRData.sSWStartDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), goWIRData.sSWStartDate)
+                tb_SW_EndDate.Text = If(IsDate(goWIRData.sSWEndDate), CDate(goWIRData.sSWEndDate).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), goWIRData.sSWEndDate)
                 tb_SW_Status.Text = goWIRData.sSWStatus
                 tb_SW_ServiceLevel.Text = goWIRData.sSWServiceLevel
                 tb_sw_deliverables.Text = goWIRData.sSWDeliverables
@@ -357,7 +355,7 @@ Public Class frmMain
             tb_Model.Text = "n/a"
             tb_Line.Text = "n/a"
             tb_Description.Text = "n/a"
-            tb_Now.Text = SortDate(Now)
+            tb_Now.Text = SortDate(Now.ToString(New CultureInfo("en-US", False)))
             optVPC.Checked = False
 
             'Clear the serial number
