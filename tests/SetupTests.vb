@@ -120,6 +120,21 @@ Public Class SetupTests
     End Property
 
     <Fact>
+    Public Sub Start_TheClientsLogsFolderCannotBeWritten_LogsToTheTempFolder()
+        Const sClientKey As String = "SOFTWARE\Microsoft\SMS\Client\Configuration\Client Properties"
+        Using oKey As RegistryKey = Registry.LocalMachine.CreateSubKey(sClientKey)
+            oKey.SetValue("Local SMS Path", Path.Combine(msDir, "NoSuchFolder") & Path.DirectorySeparatorChar)
+        End Using
+        Try
+            WIRv3Setup.GeneralModule.GetLogFilePath()
+            Assert.Equal(Path.GetTempPath().TrimEnd(Path.DirectorySeparatorChar) & "\WIRv3_Setup.log", G.gsLogFileName)
+            Assert.Contains("Current User does not have permissions to Local SMS Path.", Log)
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree(sClientKey, False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LicencePage_RefusesAFileThatIsNotLic_AndAKeyTheLicenceServiceRefuses()
         Dim oTexts = ImportLicence(Path.Combine(msDir, "licence.txt"))
         Assert.Contains(oTexts, Function(s) s.Contains("Invalid License File."))
@@ -173,6 +188,7 @@ Public Class SetupTests
     <Fact>
     Public Sub OptionsPage_NoReportingPoint_ReportsCannotBeChosen()
         SeedSite(msRepository)
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\SMS\Setup", False) ' nor the site's setup key
         BehindTheLicenceCheck()
         moForm.btnNext6.PerformClick()
         Assert.False(moForm.chkReports.Enabled OrElse moForm.chkReports.Checked)

@@ -31,6 +31,8 @@ Module GeneralModule
             ' The registry value is joined with no separator, so it must already end with a
             ' backslash.
             gsLogFileName = oSMSKey.GetValue("Local SMS Path") & "logs\WIRv3_Setup.log"
+            CheckForDirectoryAccess()
+            oSMSKey.Close()
         Else
             oRegKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
             oSMSKey = oRegKey.OpenSubKey("SOFTWARE\Microsoft\SMS\Client\Configuration\Client Properties")

@@ -153,8 +153,9 @@ Public Class frmMain
             Else
                 RegKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
                 RegKey = RegKey.OpenSubKey("SOFTWARE\Microsoft\SMS\Setup")
-                sSCCMDir = CStr(RegKey.GetValue("Installation Directory"))
+                If Not RegKey Is Nothing Then sSCCMDir = CStr(RegKey.GetValue("Installation Directory"))
             End If
+            If Not RegKey Is Nothing Then RegKey.Close()
 
             Select Case gsSCCMVer
                 Case "CM07"
@@ -349,6 +350,7 @@ Public Class frmMain
         Dim iIndex As Integer
 
         If gsSCCMVer = "CM07" Then
+            lstSRSConnect.Items.Clear()
             lstSRSConnect.Items.Add("https://" + gsServer + "/reportserver")
         Else
             'Clear Listbox
@@ -418,7 +420,7 @@ Public Class frmMain
 
         Dim iPos As Integer = gsSRSFolder.LastIndexOf("/")
         gsParentFolder = gsSRSFolder.Substring(iPos + 1)
-        gsSRSFolder = gsSRSFolder.Substring(0, iPos)
+        gsSRSFolder = gsSRSFolder.Substring(0, Math.Max(iPos, 0))
     End Sub
 
     Private Sub cmdCancel2_Click(sender As Object, e As EventArgs) Handles cmdCancel2.Click
