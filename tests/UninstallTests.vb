@@ -46,6 +46,11 @@ Public Class UninstallTests
 
     Private moWindow As WIR_Uninstall.frmMain
 
+    Private Sub ReportingPointDown()
+        WriteClass(msSite, "SMS_SCI_SysResUse", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
+            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("REPORTSERVERURI", "Value2", "http://127.0.0.1:" & FreePort() & "/ReportServer"))))
+    End Sub
+
     <Fact>
     Public Sub Window_RemovesTheCheckedItems_AndSaysCompleted()
         Dim oTexts = RunWindow(True, True, True)
@@ -58,8 +63,7 @@ Public Class UninstallTests
 
     <Fact>
     Public Sub Window_ReportingPointDown_SaysSo_AndStillRemovesTheRest()
-        WriteClass(msSite, "SMS_SCI_SysResUse", New XElement("instance", New XAttribute("SiteCode", "ABC"), New XAttribute("RoleName", "SMS SRS Reporting Point"),
-            New XElement("Props", Prop("ROOTFOLDER", "Value2", "ConfigMgr_ABC"), Prop("REPORTSERVERURI", "Value2", "http://127.0.0.1:" & FreePort() & "/ReportServer"))))
+        ReportingPointDown()
         Dim oTexts = RunWindow(True, True, False)
         Assert.Contains(oTexts, Function(s) s.Contains("Unable to connect to SSRS"))
         Assert.True(ReportsExist)
@@ -78,6 +82,9 @@ Public Class UninstallTests
         Assert.Contains("Base folder: ConfigMgr_ABC", sLog)
         Assert.Contains("SRS Report Server: RPSERVER", sLog)
         Assert.Contains("Report Server URI: http://127.0.0.1:" & moServer.Port & "/ReportServer", sLog)
+
+        ReportingPointDown() ' logged, and the run ends with no message box to wait for
+        Assert.Contains("Unable to connect to SSRS", RunUninstall("/SILENT"))
     End Sub
 
     <Fact>

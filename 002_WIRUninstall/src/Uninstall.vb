@@ -190,7 +190,7 @@ Module Uninstall
         If oError = False Then
             AddLine("Unable to connect to SSRS. REPORTS WILL NOT BE CREATED.", 2)
             AddLine("If Unable to connect to SSRS Error message is displayed the error is likely to be related to Name resolution, Firewall issue or access rights. Please confirm that all items are working correctly from the site server. A quick test to confirm access is to use internet explorer and browse to http://<Your FQDN of you SSRS server>/ReportServer for example http://ssrs.ralrato.com/Reportserver", 2)
-            MsgBox("Unable to connect to SSRS. REPORTS WILL NOT BE CREATED. Please see log file.")
+            If gbSilent = False Then MsgBox("Unable to connect to SSRS. REPORTS WILL NOT BE CREATED. Please see log file.")
             gbConnectedToRP = False
         End If
     End Sub
@@ -301,7 +301,7 @@ Module Uninstall
     Public Sub GetLogFilePath()
         Dim rKey As Microsoft.Win32.RegistryKey
         Dim sSubKey = "Software\\Microsoft\\SMS\\Client\\Configuration\\Client Properties"
-        rKey = Registry.LocalMachine.OpenSubKey(sSubKey, True)
+        rKey = Registry.LocalMachine.OpenSubKey(sSubKey)
         If Not rKey Is Nothing Then
             ' The registry value must end with a backslash, because "logs\" is appended directly.
             gsLogFileName = rKey.GetValue("Local SMS Path", "") & "logs\WIR_Uninstall.log"

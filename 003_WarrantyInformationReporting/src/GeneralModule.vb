@@ -281,7 +281,7 @@ ByVal vstrDecryptionKey As String) As String
         Try
             Dim key As RegistryKey
             Dim reg As String = "Software\\Microsoft\\SMS\\Client\\Configuration\\Client Properties"
-            key = Registry.LocalMachine.OpenSubKey(reg, True)
+            key = Registry.LocalMachine.OpenSubKey(reg)
             If Not (key Is Nothing) Then
                 gsLogFileName = key.GetValue("Local SMS Path", "") & "logs\WIRv3.log"
                 CheckForDirectoryAccess()
