@@ -83,7 +83,7 @@ Module Uninstall
 
     Private Sub DeleteReports()
         Dim i As Integer
-        Dim srErr As String
+        Dim sReportFolder As String
         Call GetBaseFolder()
         Try
             ' GetBaseFolder fills gsReportServerURI from index 1 and never uses index 0, so the
@@ -99,11 +99,11 @@ Module Uninstall
                         frmMain.prgUninstall.Increment(1)
                     End If
                     AddLine("Deleteing reports", 1)
-                    srErr = "/" & gsSRSFolder & "/" & "Warranty Information Reporting v3"
+                    sReportFolder = "/" & gsSRSFolder & "/" & "Warranty Information Reporting v3"
                     ' The inner Try lets a failed delete on one report server go on to the next
                     ' URI.
                     Try
-                        oRS2010.DeleteItem(srErr)
+                        oRS2010.DeleteItem(sReportFolder)
                     Catch ex As Exception
                         AddLine("Error in DeleteReports: " & ex.Message, 3)
                     End Try
@@ -148,11 +148,11 @@ Module Uninstall
     End Sub
 
     Private Sub SetSRSCredentials()
-        Dim oError As Boolean = False
-        Dim oLine As String
+        Dim bConnected As Boolean = False
+        Dim sURL As String
         AddLine("Setting up SRS Credentials for: " & gsSRSConnect, 1)
-        ' oError True means connected here. Only the Catch sets it to False.
-        oError = True
+        ' Only the Catch sets bConnected to False.
+        bConnected = True
         Try
             oRS2010.Url = gsSRSConnect
             oRS2010.Credentials = System.Net.CredentialCache.DefaultCredentials
@@ -161,33 +161,33 @@ Module Uninstall
             oRS2010.GetSystemPermissions()
         Catch ex As Exception
             AddLine("Error when connecting to SRS URL: " & gsSRSConnect & " " & ex.Message, 3)
-            oError = False
+            bConnected = False
         End Try
 
         'Try http if the first connection failed
-        If oError = True Then
+        If bConnected = True Then
             gbConnectedToRP = True
         Else
             ' Retry with https swapped for http. A URL that is already http is retried unchanged.
             Try
-                oLine = gsSRSConnect
-                oLine = oLine.Replace("https:", "http:")
-                AddLine("Trying http: " & oLine, 1)
-                oRS2010.Url = oLine
+                sURL = gsSRSConnect
+                sURL = sURL.Replace("https:", "http:")
+                AddLine("Trying http: " & sURL, 1)
+                oRS2010.Url = sURL
                 oRS2010.Credentials = System.Net.CredentialCache.DefaultCredentials
                 oRS2010.GetSystemPermissions()
-                ' Set only after the second probe returns, so a second failure leaves oError
+                ' Set only after the second probe returns, so a second failure leaves bConnected
                 ' False.
-                oError = True
+                bConnected = True
                 gbConnectedToRP = True
             Catch ex As Exception
-                AddLine("Error when connecting to SRS URL: " & oLine & " " & ex.Message, 3)
+                AddLine("Error when connecting to SRS URL: " & sURL & " " & ex.Message, 3)
             End Try
         End If
         ' Reached only when both attempts failed. gbConnectedToRP is module-level and carries over
         ' between URIs, so each outcome sets it again and DeleteReports skips a URI that could not
         ' connect.
-        If oError = False Then
+        If bConnected = False Then
             AddLine("Unable to connect to SSRS. REPORTS WILL NOT BE CREATED.", 2)
             AddLine("If Unable to connect to SSRS Error message is displayed the error is likely to be related to Name resolution, Firewall issue or access rights. Please confirm that all items are working correctly from the site server. A quick test to confirm access is to use internet explorer and browse to http://<Your FQDN of you SSRS server>/ReportServer for example http://ssrs.ralrato.com/Reportserver", 2)
             If gbSilent = False Then MsgBox("Unable to connect to SSRS. REPORTS WILL NOT BE CREATED. Please see log file.")
@@ -281,21 +281,21 @@ Module Uninstall
     End Sub
 
     Private Sub FindTempDirectory()
-        Dim stringBuidler As String = ""
-        Dim TheTempFileName As String
+        Dim sCurrentChar As String = ""
+        Dim sTempFileName As String
         ' GetTempFileName creates an empty temp file and returns its full path.
-        TheTempFileName = My.Computer.FileSystem.GetTempFileName
-        Dim discard As Integer
-        Dim CharPos As Integer = TheTempFileName.Length
+        sTempFileName = My.Computer.FileSystem.GetTempFileName
+        Dim iCharCount As Integer
+        Dim CharPos As Integer = sTempFileName.Length
         ' Walks back to the last separator. For "C:\Temp\tmp1A.tmp", which has 17 characters, it
-        ' stops at index 7 with discard 10, and Remove leaves "C:\Temp".
-        While Not (stringBuidler = Path.DirectorySeparatorChar Or CharPos = 1)
+        ' stops at index 7 with iCharCount 10, and Remove leaves "C:\Temp".
+        While Not (sCurrentChar = Path.DirectorySeparatorChar Or CharPos = 1)
             CharPos -= 1
-            stringBuidler = TheTempFileName.Substring(CharPos, 1)
-            discard += 1
+            sCurrentChar = sTempFileName.Substring(CharPos, 1)
+            iCharCount += 1
         End While
-        gsLogFileName = TheTempFileName.Remove(CharPos, discard) & "\WIR_Uninstall.log"
-        My.Computer.FileSystem.DeleteFile(TheTempFileName)
+        gsLogFileName = sTempFileName.Remove(CharPos, iCharCount) & "\WIR_Uninstall.log"
+        My.Computer.FileSystem.DeleteFile(sTempFileName)
     End Sub
 
     Public Sub GetLogFilePath()
@@ -313,24 +313,24 @@ Module Uninstall
     End Sub
 
     Public Function LogDate(ByVal sDate As String) As String
-        Dim Day As String
-        Dim CCM As String, SCOM As String
-        Day = Microsoft.VisualBasic.DateAndTime.Day(CDate(sDate))
-        CCM = Microsoft.VisualBasic.DateAndTime.Month(CDate(sDate))
-        SCOM = Microsoft.VisualBasic.DateAndTime.Year(CDate(sDate))
+        Dim sDay As String
+        Dim sMonth As String, sYear As String
+        sDay = Microsoft.VisualBasic.DateAndTime.Day(CDate(sDate))
+        sMonth = Microsoft.VisualBasic.DateAndTime.Month(CDate(sDate))
+        sYear = Microsoft.VisualBasic.DateAndTime.Year(CDate(sDate))
         ' Month-day-year with no zero padding.
-        LogDate = CCM & "-" & Day & "-" & SCOM
+        LogDate = sMonth & "-" & sDay & "-" & sYear
     End Function
 
     Public Sub CheckLogfile(ByVal logsize As Long)
         Dim sLogRotateName As String = gsLogFileName
-        Dim sLogLenghtFinder As New System.IO.FileInfo(gsLogFileName)
-        If sLogLenghtFinder.Length > logsize Then
+        Dim oLogFile As New System.IO.FileInfo(gsLogFileName)
+        If oLogFile.Length > logsize Then
             ' The last character is replaced, so WIR_Uninstall.log rotates to WIR_Uninstall.lo_.
             ' Only one old copy is kept, and FileInfo.Delete does nothing if that file is absent.
             sLogRotateName = sLogRotateName.Remove(sLogRotateName.Length - 1) & "_"
-            Dim sAFinder As New System.IO.FileInfo(sLogRotateName)
-            sAFinder.Delete()
+            Dim oOldLog As New System.IO.FileInfo(sLogRotateName)
+            oOldLog.Delete()
             Dim NewFile As New System.IO.FileInfo(gsLogFileName)
             NewFile.MoveTo(sLogRotateName)
         End If
@@ -340,20 +340,20 @@ Module Uninstall
         ' The file is opened, appended to and closed on every call. This is the cost of not
         ' holding a handle.
         Dim objFS As New System.IO.FileStream(gsLogFileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-        Dim objReader As New System.IO.StreamWriter(objFS)
-        objReader.BaseStream.Seek(0, System.IO.SeekOrigin.End)
+        Dim objWriter As New System.IO.StreamWriter(objFS)
+        objWriter.BaseStream.Seek(0, System.IO.SeekOrigin.End)
         Dim sComponent As String
         sComponent = Application.ProductName
-        Dim sContext As String
-        sContext = "0"
+        Dim sThread As String
+        sThread = "0"
         Dim sFile As String
         sFile = Application.ExecutablePath
         Dim LogSize As Integer
         LogSize = 2000000
         ' Uses the configuration-management log line format. Type 1 is info, 2 is a warning and 3
         ' is an error.
-        objReader.WriteLine("<![LOG[" & Line & "]LOG]!><time=""" & Right("0" & (Hour(Now)), 2) & ":" & Right("0" & (Minute(Now)), 2) & ":" & Right("0" & (Second(Now)), 2) & ".000+240"" date=""" & LogDate(Date.Today) & """ component=""" & sComponent & """ context="""" type=""" & Type & """ thread=""" & sContext & """ file=""" & sFile & """>")  'Date doesnt have leading zeros
-        objReader.Close()
+        objWriter.WriteLine("<![LOG[" & Line & "]LOG]!><time=""" & Right("0" & (Hour(Now)), 2) & ":" & Right("0" & (Minute(Now)), 2) & ":" & Right("0" & (Second(Now)), 2) & ".000+240"" date=""" & LogDate(Date.Today) & """ component=""" & sComponent & """ context="""" type=""" & Type & """ thread=""" & sThread & """ file=""" & sFile & """>")  'Date doesnt have leading zeros
+        objWriter.Close()
         ' Size is checked after the write, so the file can pass 2,000,000 bytes by one line before
         ' it rotates.
         CheckLogfile(LogSize)
@@ -398,7 +398,7 @@ Module Uninstall
     Function ConnectToWMI(ByVal server, ByVal userName, ByVal userPassword)
         ' Errors do not throw here. Err.Number is checked after each connect stage instead.
         On Error Resume Next
-        Dim dirtyRead
+        Dim localConnection
         Dim providers
         Dim provider
         Dim connector : connector = CreateObject("WbemScripting.SWbemLocator")
@@ -406,7 +406,7 @@ Module Uninstall
         connector.Security_.AuthenticationLevel = 6
         Dim net : net = CreateObject("WScript.NetWork")
         If UCase(net.ComputerName) = UCase(server) Then
-            dirtyRead = True
+            localConnection = True
             userName = "smsdomain\administrator"
             userPassword = "password"
             server = "\\sgsServer"
