@@ -55,7 +55,7 @@ Module GeneralModule
     Function ReadInfofromCommandLine(ByVal sSwitch As String)
         Const cForwardSlash = "/"
         Const cDoubleQuotes = """"
-        Dim sSlash As String = ""
+        Dim sCommandLine As String = ""
         Dim i As Integer 'Use this variable to loop of the length of the command string.
         Dim sLetter As String = "" 'Use this variable to read one letter at a time from the string.
         Dim sString As String = "" 'Declare a string and initialize it to empty.
@@ -64,9 +64,9 @@ Module GeneralModule
 
         ReadInfofromCommandLine = False 'Default return
         Try
-            sSlash = Command() 'sSlash will store the command line.
-            For i = 0 To sSlash.Length - 1 '0 is added since i starts from zero nevertheless the length of the string starts counting from 1 - We need to subtract 1 from the length of the string so that our code makes sense
-                sLetter = sSlash.Substring(i, 1) 'Get one letter at a time from the string.
+            sCommandLine = Command() 'Store the command line.
+            For i = 0 To sCommandLine.Length - 1 '0 is added since i starts from zero nevertheless the length of the string starts counting from 1 - We need to subtract 1 from the length of the string so that our code makes sense
+                sLetter = sCommandLine.Substring(i, 1) 'Get one letter at a time from the string.
                 If sLetter = cForwardSlash And bGetInfo = False Then 'Do we have a forward slash outside the value?
                     bReadSwitch = True 'Yes, set the variable to TRUE.
                     sString = "" 'Make sure you empty the variable.
@@ -296,11 +296,11 @@ ByVal vstrDecryptionKey As String) As String
     End Sub
 
     Private Sub CheckForDirectoryAccess()
-        Dim s As FileStream
+        Dim fs As FileStream
 
         Try
-            s = New FileStream(gsLogFileName, FileMode.OpenOrCreate, FileAccess.Write)
-            s.Close()
+            fs = New FileStream(gsLogFileName, FileMode.OpenOrCreate, FileAccess.Write)
+            fs.Close()
         Catch ex As Exception
             FindTempDirectory()
             AddLine("Current User does not have permissions to Local SMS Path: " & gsLogFileName, 1)
@@ -363,17 +363,17 @@ ByVal vstrDecryptionKey As String) As String
 
     Private Sub GetWMIOS()
 
-        Dim s As New ManagementObjectSearcher
-        Dim s2 As New ManagementObject
+        Dim oSearcher As New ManagementObjectSearcher
+        Dim oOS As New ManagementObject
 
         Dim sName As String
         Dim sVersion As String
 
         Try
-            s.Query.QueryString = "Select * from win32_OperatingSystem"
-            For Each s2 In s.Get
-                sName = s2.Item("name").ToString
-                sVersion = s2.Item("version").ToString
+            oSearcher.Query.QueryString = "Select * from win32_OperatingSystem"
+            For Each oOS In oSearcher.Get
+                sName = oOS.Item("name").ToString
+                sVersion = oOS.Item("version").ToString
                 AddLine("OS (WMI)): " & sName, 1)
                 AddLine("OS version: " & sVersion, 1)
             Next

@@ -560,15 +560,15 @@ Module WorkingCode
         Dim managementclass As Object
         Dim moc As Object
         Dim XML_Temp As String
-        Dim iCharacterLimitShort As Integer
-        Dim iCharacterLimitNormal As Integer
-        Dim iCharacterLimitLong As Integer
-        Dim iCharacterLimitVeryLong As Integer
+        Dim iCimTypeString As Integer
+        Dim iCimTypeBoolean As Integer
+        Dim iCimTypeDateTime As Integer
+        Dim iCimTypeUInt32 As Integer
 
-        iCharacterLimitShort = 8
-        iCharacterLimitNormal = 11
-        iCharacterLimitLong = 101
-        iCharacterLimitVeryLong = 19
+        iCimTypeString = 8
+        iCimTypeBoolean = 11
+        iCimTypeDateTime = 101
+        iCimTypeUInt32 = 19
 
         'check that it should write
         If giReliability > 100 Then
@@ -627,58 +627,57 @@ Module WorkingCode
             ' CheckDateCollected, UpdateWMIDate and DeleteWMIClass read, including Manufacture and
             ' Serial_Number.
             moc.Path_.Class = "ES_Warranty3"
-            ' The second argument of Properties_.Add is a CIM type code, not a length, so these
-            ' iCharacterLimit values set each property's type. Changing one changes how WMI stores
-            ' that property and what ReadWarrantyFromWMI gets back.
-            moc.Properties_.add("ES_Warranty3_Key", iCharacterLimitShort)
+            ' The second argument of Properties_.Add is the property's CIM type. Changing one changes
+            ' how WMI stores that property and what ReadWarrantyFromWMI gets back.
+            moc.Properties_.add("ES_Warranty3_Key", iCimTypeString)
             ' The key qualifier makes ES_Warranty3_Key the instance key. The instance below always
             ' sets it to the same text, so the class holds one instance and each Put_ replaces the
             ' previous one.
             moc.Properties_("ES_Warranty3_Key").Qualifiers_.add("key", True)
 
-            moc.Properties_.add("Line", iCharacterLimitShort)
-            moc.Properties_.add("Manufacture", iCharacterLimitShort)
-            moc.Properties_.add("Model", iCharacterLimitShort)
-            moc.Properties_.add("Serial_Number", iCharacterLimitShort)
-            moc.Properties_.add("Description", iCharacterLimitShort)
-            moc.Properties_.add("VPC", iCharacterLimitNormal)
-            moc.Properties_.add("CheckedDate", iCharacterLimitLong)
-            moc.Properties_.add("HWServiceType", iCharacterLimitShort)
-            moc.Properties_.add("HWStatus", iCharacterLimitShort)
-            moc.Properties_.add("HWServiceLevel", iCharacterLimitShort)
-            moc.Properties_.add("HWDeliverables", iCharacterLimitShort)
-            moc.Properties_.add("HWStartDateTime", iCharacterLimitLong)
-            moc.Properties_.add("HWEndDateTime", iCharacterLimitLong)
-            moc.Properties_.add("SWServiceType", iCharacterLimitShort)
-            moc.Properties_.add("SWStatus", iCharacterLimitShort)
-            moc.Properties_.add("SWServiceLevel", iCharacterLimitShort)
-            moc.Properties_.add("SWDeliverables", iCharacterLimitShort)
-            moc.Properties_.add("SWStartDateTime", iCharacterLimitLong)
-            moc.Properties_.add("SWEndDateTime", iCharacterLimitLong)
-            moc.Properties_.add("Version", iCharacterLimitShort)
-            moc.Properties_.add("Lic_To", iCharacterLimitShort)
-            moc.Properties_.add("DataSourceCheck", iCharacterLimitVeryLong)
-            moc.Properties_.add("ErrorCode", iCharacterLimitVeryLong)
-            moc.Properties_.add("Heading1", iCharacterLimitShort)
-            moc.Properties_.add("Heading2", iCharacterLimitShort)
-            moc.Properties_.add("Heading3", iCharacterLimitShort)
-            moc.Properties_.add("Heading4", iCharacterLimitShort)
-            moc.Properties_.add("Heading5", iCharacterLimitShort)
-            moc.Properties_.add("Heading6", iCharacterLimitShort)
-            moc.Properties_.add("Heading7", iCharacterLimitShort)
-            moc.Properties_.add("Heading8", iCharacterLimitShort)
-            moc.Properties_.add("Heading9", iCharacterLimitShort)
-            moc.Properties_.add("Heading10", iCharacterLimitShort)
-            moc.Properties_.add("Field1", iCharacterLimitShort)
-            moc.Properties_.add("Field2", iCharacterLimitShort)
-            moc.Properties_.add("Field3", iCharacterLimitShort)
-            moc.Properties_.add("Field4", iCharacterLimitShort)
-            moc.Properties_.add("Field5", iCharacterLimitShort)
-            moc.Properties_.add("Field6", iCharacterLimitShort)
-            moc.Properties_.add("Field7", iCharacterLimitShort)
-            moc.Properties_.add("Field8", iCharacterLimitShort)
-            moc.Properties_.add("Field9", iCharacterLimitShort)
-            moc.Properties_.add("Field10", iCharacterLimitShort)
+            moc.Properties_.add("Line", iCimTypeString)
+            moc.Properties_.add("Manufacture", iCimTypeString)
+            moc.Properties_.add("Model", iCimTypeString)
+            moc.Properties_.add("Serial_Number", iCimTypeString)
+            moc.Properties_.add("Description", iCimTypeString)
+            moc.Properties_.add("VPC", iCimTypeBoolean)
+            moc.Properties_.add("CheckedDate", iCimTypeDateTime)
+            moc.Properties_.add("HWServiceType", iCimTypeString)
+            moc.Properties_.add("HWStatus", iCimTypeString)
+            moc.Properties_.add("HWServiceLevel", iCimTypeString)
+            moc.Properties_.add("HWDeliverables", iCimTypeString)
+            moc.Properties_.add("HWStartDateTime", iCimTypeDateTime)
+            moc.Properties_.add("HWEndDateTime", iCimTypeDateTime)
+            moc.Properties_.add("SWServiceType", iCimTypeString)
+            moc.Properties_.add("SWStatus", iCimTypeString)
+            moc.Properties_.add("SWServiceLevel", iCimTypeString)
+            moc.Properties_.add("SWDeliverables", iCimTypeString)
+            moc.Properties_.add("SWStartDateTime", iCimTypeDateTime)
+            moc.Properties_.add("SWEndDateTime", iCimTypeDateTime)
+            moc.Properties_.add("Version", iCimTypeString)
+            moc.Properties_.add("Lic_To", iCimTypeString)
+            moc.Properties_.add("DataSourceCheck", iCimTypeUInt32)
+            moc.Properties_.add("ErrorCode", iCimTypeUInt32)
+            moc.Properties_.add("Heading1", iCimTypeString)
+            moc.Properties_.add("Heading2", iCimTypeString)
+            moc.Properties_.add("Heading3", iCimTypeString)
+            moc.Properties_.add("Heading4", iCimTypeString)
+            moc.Properties_.add("Heading5", iCimTypeString)
+            moc.Properties_.add("Heading6", iCimTypeString)
+            moc.Properties_.add("Heading7", iCimTypeString)
+            moc.Properties_.add("Heading8", iCimTypeString)
+            moc.Properties_.add("Heading9", iCimTypeString)
+            moc.Properties_.add("Heading10", iCimTypeString)
+            moc.Properties_.add("Field1", iCimTypeString)
+            moc.Properties_.add("Field2", iCimTypeString)
+            moc.Properties_.add("Field3", iCimTypeString)
+            moc.Properties_.add("Field4", iCimTypeString)
+            moc.Properties_.add("Field5", iCimTypeString)
+            moc.Properties_.add("Field6", iCimTypeString)
+            moc.Properties_.add("Field7", iCimTypeString)
+            moc.Properties_.add("Field8", iCimTypeString)
+            moc.Properties_.add("Field9", iCimTypeString)
+            moc.Properties_.add("Field10", iCimTypeString)
 
 
             If gbVerbose Then AddLine("iStart of adding Data Object", 1)
